@@ -1,0 +1,146 @@
+Imports System.Windows.Forms.VisualStyles.VisualStyleElement
+Imports System.Drawing.Printing
+Imports System.Runtime.CompilerServices
+
+#Region "3"
+
+Partial Public Class c3K6
+    Dim flag As Boolean
+    Private firstBox As String = "0"
+    Private lastBox As String = "0"
+    Private lastBox_Serial As String = ""
+    Private firstBox_Serial As String = ""
+    Private txtBarcodeInput As Object
+    Private lblStatus As Object
+    Private FULL_WEIGHT As Integer = 500
+    Private NumUpDownNumberOfBoxes As Object
+    Private isManager As Boolean
+    Private LogPallets As Object
+    Private txtPlusPAL As Object
+    Private plusBox As Boolean
+    Private lblYITROT As Object
+    Private lblCancelYitrot As Object
+    Private bigbagQuant As Object
+    Private lblMoNumberValue As Object
+    Private timeisWithinLimitsToReport As Boolean
+    Private lblRollStd As Object
+    Private lblLastPalName As Object
+    Private numericRollLength As Object
+    Private lblTotalValueADDPAL As Object
+    Private lblShift As Object
+    Private ReadOnly timerCurrentTime As Object
+    Private ReadOnly lblCurrentTime As Object
+    Private ReadOnly btnPrintCopy As Object
+    Private ReadOnly lblApproveYitrot As Object
+    Private ReadOnly lblFirstBox As Object
+    Private ReadOnly chBigbagFull As Object
+    Private ReadOnly lblRollCOEF As Object
+    Private ReadOnly lblLastTimeValue As Object
+    Private ReadOnly lblTotalValue As Object
+    Private ReadOnly lblROLLReq As Object
+    Private ReadOnly txtPlus As Object
+    Private ReadOnly lblRollPalLength As Object
+    Private ReadOnly NumUpDownNumberOfBoxesADDPAL As Object
+    Private ReadOnly chkTiyrotFlag As Object
+    Private ReadOnly btnReportAndPrint As Object
+    Private ReadOnly lblAlredyBoxQnty As Object
+    Private ReadOnly lblNewBoxQnty As Object
+    Private ReadOnly lblNewQnty As Object
+    Private ReadOnly checkbox_firstlastneeded As Object
+    Private ReadOnly CheckBox_FirstLastBox As Object
+    Private ReadOnly chkFlrInventory As Object
+    Private ReadOnly PalNumber As String
+    Private ReadOnly lblLastBox_Meesege As Object
+    Private ReadOnly lblLastBox As Object
+    Property TYPEBARCODE As Object
+    Property typeOfBarcode As Object
+    Property boxBarcode As Object
+    Property totalToReport As Object
+    Property palleteData As Object
+    Private totalToPrint As Object
+    Private datetimeToReport As Object
+    Private lblWeightValue As Object
+    Private lblRollAlert As Object
+
+    ''' <summary>
+    ''' Resets the reporting screen for the next goods entry. Passing True keeps the current
+    ''' manager state and leaves the clock timer and its colour unchanged.
+    ''' </summary>
+    Public Sub a5A0(Optional ByVal w1T5 As Boolean = False)
+        Dim blocknow As New Object
+
+        lblStatus.Text = "Goods"
+        txtBarcodeInput.Enabled = True
+        txtBarcodeInput.Text = ""
+        Dim STR33_NOTES As String = "0"
+        Dim STR44_NOTES As String = "0"
+
+
+        NumUpDownNumberOfBoxes.Value = 1
+
+        blocknow = Nothing
+
+        If Not w1T5 Then
+
+            isManager = False
+            timerCurrentTime.Enabled = True
+            lblCurrentTime.ForeColor = Color.Black
+            blocknow = Nothing
+
+        End If
+
+        ' The manager icon is hidden even when True keeps isManager set.
+        LogPallets.picIsManger.Visible = False
+
+        Dim printToFromSystemGrid As New DataGridViewButtonColumn
+        With printToFromSystemGrid
+            .Name = "PrintCOPY"
+            .HeaderText = "העתק"
+            .Text = "נדרש מנהל"
+            .UseColumnTextForButtonValue = True
+        End With
+        ' Dropping and re-adding the column replaces any manager-enabled copy buttons with
+        ' locked ones, and moves the column to the end of the grid. The column must already
+        ' exist, because removing a column by a name that matches none throws.
+        LogPallets.logGrid.Columns.Remove("PrintCOPY")
+        LogPallets.logGrid.Columns.Add(printToFromSystemGrid)
+
+        Dim CancelSystemGrid As New DataGridViewButtonColumn
+        With CancelSystemGrid
+            .Name = "CancelRep"
+            .HeaderText = "בטל דיווח"
+            .Text = "נדרש מנהל"
+            .UseColumnTextForButtonValue = True
+        End With
+        ' Same replacement for the cancel buttons, which always end up after the copy column.
+        LogPallets.logGrid.Columns.Remove("CancelRep")
+        LogPallets.logGrid.Columns.Add(CancelSystemGrid)
+
+        ' Only pallet barcodes hide the copy button and clear the pallet surplus.
+        If typeOfBarcode = TYPEBARCODE.PAL Then
+            btnPrintCopy.Visible = False
+            blocknow = Nothing
+            txtPlusPAL.Text = 0
+        End If
+        plusBox = False
+
+        ' Enabled before Focus, since a disabled control cannot take focus; this sends the
+        ' next scan to the barcode box.
+        txtBarcodeInput.Enabled = True
+        txtBarcodeInput.Focus()
+
+
+        lblYITROT.Visible = False
+        lblCancelYitrot.Visible = False
+        lblApproveYitrot.Visible = False
+
+        ' The integer 0 is stored as the string "0", the same value the field starts with.
+        firstBox = 0
+        lblFirstBox.Text = "0"
+        lastBox = 0
+        blocknow = Nothing
+
+    End Sub
+
+End Class
+#End Region
