@@ -23,7 +23,6 @@ Public Class FloorLayout
 
     Private index As Integer
     Private lblMessege As Object
-    Private ReadOnly HADPASA As Object
 
     Private Sub updateScreenMACsText()
         For Each page As TabPage In HADPASA.TabPages
@@ -37,7 +36,7 @@ Public Class FloorLayout
         Next
     End Sub
     Sub updateScreensHreds()
-        Dim dt As DataTable
+        Dim dt As DataTable = GetDatatable("SELECT * FROM VIEW_MO_MINIMAL")
         For Each page As TabPage In HADPASA.TabPages
             For Each ctrl As Control In page.Controls
                 If TypeOf ctrl Is Label AndAlso ctrl.Name.StartsWith("MAC") Then
@@ -96,7 +95,7 @@ Public Class FloorLayout
                         'הצגת שרד אם קיים
                         Dim shred As String = row.Field(Of String)("SHRED").Trim()
                         If shred <> "" Then
-                            Dim shredTable As DataTable
+                            Dim shredTable As DataTable = GetDatatable("SELECT PARTNUMBER FROM VIEW_MO_MINIMAL WHERE WORKCNAME = @shred", New SqlParameter("@shred", shred))
                             Dim shredLabel As Label = TryCast(page.Controls("SHRED_" & macid), Label)
                             If shredLabel Is Nothing Then
                                 ' The shred label is created once and then found again by name, so
@@ -143,20 +142,33 @@ Public Class FloorLayout
         Dim shred As String = shredLabel.Tag.ToString()
         ' Single quotes are doubled so the shred name stays inside the SQL literal.
         Dim sql = "SELECT SERIALNAME FROM VIEW_MO_MINIMAL WHERE WORKCNAME = '" & shred.Replace("'", "''") & "'"
-        Dim dt As DataTable
+        Dim dt As DataTable = GetDatatable(sql)
         If dt.Rows.Count = 0 Then
             Exit Sub
         End If
         Dim FZ_CODE As String = dt.Rows(0).Field(Of String)("SERIALNAME")
         ' The scan code wraps the serial name, so "A7" becomes "1.A7.1".
         Dim scanCode As String = "1." + FZ_CODE + ".1"
+        barcode = scanCode
+        c3K6.Show()
+        c3K6.txtForEZbarcode(barcode)
 
+    End Sub
+
+    ''' <summary>
+    ''' Draws every page once the form is shown; RefreshTimer then refreshes the machines and shreds.
+    ''' </summary>
+    Private Sub FloorLayout_Shown(sender As Object, e As EventArgs)
+        For Each page As TabPage In HADPASA.TabPages
+            drawScreen(page, e)
+        Next
     End Sub
 
     Private Sub drawScreen(sender As Object, e As EventArgs)
         Dim dt As DataTable
         Try
             Dim sql = "SELECT * FROM VIEW_MO_MINIMAL"
+            dt = GetDatatable(sql)
 
             For Each lbl As Control In sender.Controls
                ' Mid is 1-based, so this checks the first three characters of the name.

@@ -1,12 +1,10 @@
 Public Class ClientesManagementView
-    Dim negocio As New Object
+    Dim negocio As New NegocioCliente
     ''' <summary>
     ''' The full, unfiltered list. The grid may show a filtered subset, and the search filter always
     ''' starts from this list.
     ''' </summary>
-    Dim listaClientesCompleta As List(Of Object)
-
-    Public Property DataGridView1 As Object
+    Dim listaClientesCompleta As List(Of EntidadCliente)
 
     Private Sub CargarClientes()
         Try
@@ -47,18 +45,14 @@ Public Class ClientesManagementView
 
     Private Sub BtnCrearCliente_Click(sender As Object, e As EventArgs)
         Try
-            Dim TextBox1 As Object
-            Dim TextBox2 As Object
-            Dim TextBox3 As Object
-
             ' Trim makes fields that hold only spaces count as empty.
             If TextBox1.Text.Trim = "" OrElse TextBox2.Text.Trim = "" OrElse TextBox3.Text.Trim = "" Then
                 MessageBox.Show("Por favor complete todos los campos.", "Campos incompletos", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
 
-            Dim clientenuevo As New Object
-            Dim resultado As New Object
+            Dim clientenuevo As New EntidadCliente With {.Id = ObtenerProximoId(), .Cliente = TextBox1.Text.Trim, .Telefono = TextBox2.Text.Trim, .Correo = TextBox3.Text.Trim}
+            Dim resultado As New NegocioCliente
 
             resultado.InsertarDato(clientenuevo)
 
@@ -107,7 +101,7 @@ Public Class ClientesManagementView
         ' The dialog is YesNo, so anything other than No goes on to the update.
         If resultado = DialogResult.No Then Return
 
-        Dim clienteModificado As New Object
+        Dim clienteModificado As New EntidadCliente With {.Id = idCliente, .Cliente = nombre, .Telefono = telefono, .Correo = correo}
 
         Try
             negocio.ActualizarDato(clienteModificado)
@@ -151,7 +145,7 @@ Public Class ClientesManagementView
     End Sub
 
     Private Sub TextBoxBusqueda_TextChanged(sender As Object, e As EventArgs)
-        Dim filtro As String
+        Dim filtro As String = TextBoxBusqueda.Text.ToLower()
 
         ' An empty filter puts the full list back instead of filtering.
         If filtro = "" Then
@@ -159,7 +153,7 @@ Public Class ClientesManagementView
             Return
         End If
 
-        Dim clientes_filtrados As List(Of Object) = New List(Of Object)()
+        Dim clientes_filtrados As List(Of EntidadCliente) = New List(Of EntidadCliente)()
 
         For Each cliente In listaClientesCompleta
             ' Or evaluates all three tests. A client is kept if any one field matches.
@@ -176,6 +170,6 @@ Public Class ClientesManagementView
     End Sub
 
     Private Sub ClientesForm_Load(sender As Object, e As EventArgs)
-
+        CargarClientes()
     End Sub
 End Class

@@ -151,6 +151,11 @@ Public Class ConstructionSiteManager
         For Each entry In updates
             _sensorDataCache(entry.Key) = entry.Value
         Next
+        If updates.Any(Function(entry) IsRiskThresholdExceeded(entry.Key, entry.Value)) Then
+            StopAllMachines()
+            InitiateEvacuationProtocol()
+            LogIncidentReport()
+        End If
     End Sub
 
     Private Function GetLiveSensorData() As Dictionary(Of String, Double)
@@ -334,7 +339,7 @@ Public Class ConstructionSiteManager
     Private Async Function GetWeatherForDateAsync(date_ As DateTime) As Task(Of String)
         Await Task.Delay(100) ' Simulating API call delay
         Dim conditions As String() = {"Clear", "Rain", "Storm", "Fog", "Windy"}
-        Dim index As Integer = 51
+        Dim index As Integer = New Random().Next(conditions.Length)
         Return conditions(index)
     End Function
     Public Sub UseDifferentLockTypes()

@@ -13,14 +13,6 @@ Public Class Dn29
     Public inDgima As Boolean
     Public newWeight As Boolean
 
-    Private ComboMachines As Object
-    Private lblLow As Object
-    Private lblHigh As Object
-    Private GridCurSerial As Object
-    Private ReadOnly textCustomerBarcode As Object
-    Private ReadOnly txtMO As Object
-    Private ReadOnly lblMessage As Object
-    Public Property lblHod As Object
 
     Private Sub InitDeclarations()
 
@@ -33,6 +25,7 @@ Public Class Dn29
     Public Sub SetView(ByVal DOCNO As String, ByVal SERIALNAME As String)
         Dim sql As String = "ALTER VIEW [dbo].[ROTL_T] AS  SELECT 'weight' as label, '(' + CONVERT(NVARCHAR(10) , ROW_NUMBER() OVER(ORDER BY T.ROTL_CAVITY ASC))  + ')' + ' - ' + CONVERT(NVARCHAR(10) ,T.ROTL_CAVITY) AS ID,CONVERT(FLOAT, system.dbo.tabula_hebconvert(TL.RESCODE)) * 100 as V,convert(float, TL.MINVALUE) * 100 as L,CONVERT(FLOAT ,TL.MAXVALUE) * 100 AS U FROM TRANSLABANALYSES TL INNER JOIN TRANSORDER T ON T.TRANS = TL.TRANS INNER JOIN DOCUMENTS D ON T.DOC = D.DOC AND T.TYPE = D.TYPE INNER JOIN SERIAL S ON T.SERIAL = S.SERIAL "
         sql &= " WHERE DOCNO='" & DOCNO & "' AND SERIALNAME = '" & SERIALNAME & "'"
+        GetDatatable(sql)
 
 
     End Sub
@@ -47,7 +40,7 @@ Public Class Dn29
     End Sub
     Private Sub initControls()
         Dim sql As String = "SELECT '-1' AS SERIALNAME, '00_בחר מכונה' as WORKCDES UNION SELECT SERIALNAME, WORKCDES FROM [VIEW_MO] WHERE ROTL_ISACTIVE = 'Y' ORDER BY WORKCDES"
-        Dim dt As DataTable
+        Dim dt As DataTable = GetDatatable(sql)
         Me.ComboMachines.DataSource = dt
         Me.ComboMachines.ValueMember = "SERIALNAME"
         Me.ComboMachines.DisplayMember = "WORKCDES"
@@ -64,7 +57,7 @@ Public Class Dn29
         lblMessage.Text = ""
         Dim sql As Object = "SELECT * FROM VIEW_MO WHERE SERIALNAME ='" & txtMO.Text & "'"
 
-        Dim dt As DataTable
+        Dim dt As DataTable = GetDatatable(sql)
         If dt.Rows.Count > 0 And _
         dt.Rows(0).Item("ROTL_ISACTIVE") <> "Y" Then
             lblHod.Text = " פקע לא פעילה !!! מוצר" & vbNewLine _
@@ -80,6 +73,9 @@ Public Class Dn29
         Else
             curSerialName = txtMO.Text
             curPartName = dt.Rows(0).Item("PARTNUMBER")
+            ' The serial's sample document, joined as RefreshGrid and SetView join it.
+            Dim docTable As DataTable = GetDatatable("SELECT D.DOCNO FROM DOCUMENTS D INNER JOIN TRANSORDER T ON T.DOC = D.DOC AND T.TYPE = D.TYPE INNER JOIN SERIAL S ON T.SERIAL = S.SERIAL WHERE S.SERIALNAME = @serial", New SqlParameter("@serial", curSerialName))
+            curDocno = If(docTable.Rows.Count = 0, "", docTable(0)("DOCNO"))
             If curDocno <> "" And curSerialName <> "" Then
             End If
 
@@ -91,6 +87,7 @@ Public Class Dn29
             lblHod.ForeColor = Color.DarkSlateBlue
             ' -----------ROTL_QC_PARTWHEIGHTS++++++++++++++'
             sql = "SELECT * FROM ROTL_QC_PARTWHEIGHTS WHERE PARTNAME = '" & dt.Rows(0).Item("PARTNUMBER") & "'"
+            dt = GetDatatable(sql)
             MIN_WEIGHT = 0
             MAX_WEIGHT = 0
 
@@ -123,7 +120,7 @@ Public Class Dn29
             Dim sql As String
 
             sql = "SELECT S.SERIALNAME FROM CUSTPARTA CPA,CUSTPART CP,SERIAL S WHERE CPA.CUSTPART = CP.CUSTPART AND CP.PART = S.PART AND S.ROTL_ISACTIVE = 'Y' AND CPA.CUSTPARTBARCODE ='" & textCustomerBarcode.Text & "'"
-            Dim dt As DataTable
+            Dim dt As DataTable = GetDatatable(sql)
 
             If dt.Rows.Count <> 1 Then
                 Me.lblHod.Text = "אין פקע פעילה לברקוד נבחר"
@@ -174,7 +171,6 @@ Public Class Dn29
     End Sub
     Public Delegate Sub PortDataReceivedParse(ByVal text As String)
     Public Sub parsedataSerial(ByVal message As String)
-        Dim TextCustomerWeight As Object = Nothing
         If TextCustomerWeight.InvokeRequired Then
             TextCustomerWeight.Invoke(New PortDataReceivedParse(AddressOf parsedataSerial), message)
             Return
@@ -185,14 +181,11 @@ Public Class Dn29
         ShowIsValidWeight()
     End Sub
     Public Sub ShowIsValidWeight()
-        Dim lblprobup As Object = Nothing
         lblprobup.Visible = (MAX_WEIGHT > 0 And (CUR_WEIGHT > MAX_WEIGHT Or CUR_WEIGHT < MIN_WEIGHT))
-        Dim lblprobok As Object = Nothing
         lblprobok.Visible = (MAX_WEIGHT > 0 And (CUR_WEIGHT <= MAX_WEIGHT And CUR_WEIGHT >= MIN_WEIGHT))
     End Sub
     Private Sub BtnAddWeight_Click(ByVal sender As Object, ByVal e As EventArgs)
         inReadMode = True
-        Dim BackgroundWorker1 As Object = Nothing
         BackgroundWorker1.RunWorkerAsync()
 
 
@@ -200,7 +193,6 @@ Public Class Dn29
     Private Sub BtnAddWeight_MouseUp(ByVal sender As Object, ByVal e As EventArgs)
         inReadMode = False
         parsedataSerial("משקל")
-        Dim BackgroundWorker1 As Object = Nothing
         BackgroundWorker1.CancelAsync()
 
     End Sub
@@ -237,16 +229,19 @@ Public Class Dn29
         If MsgBox("האם אתה בטוח שברצונך לסיים את טופס הדגימה?", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
             Dim sql As String
             sql = "DELETE FROM GENERALLOAD WHERE LINE > 0 "
+            GetDatatable(sql)
 
             sql = "insert into GENERALLOAD (RECORDTYPE, LINE, TEXT1, TEXT2) VALUES('1',1,'" _
                 & curDocno & " ','תיפוס')"
+            GetDatatable(sql)
 
-            Shell("\\192.168.1.1\priority\bin.95\winrun """" tabula YOUR_PASSWORD \\192.168.1.1\priority\system\prep arda WINPROC -I ROTL_DOCUMENTS_G", AppWinStyle.MinimizedFocus)
+            Shell(My.Settings.PriorityWinrun & " """" tabula YOUR_PASSWORD \\192.168.1.1\priority\system\prep arda WINPROC -I ROTL_DOCUMENTS_G", AppWinStyle.MinimizedFocus)
 
             sql = "insert into ROTL_DBTRIGGER (LINE, NAME, USERNAME, PASSWORD, TYPE) VALUES((SELECT MAX(LINE) + 1 FROM ROTL_DBTRIGGER),'ROTL_DOCUMENTS_G','tabula','YOUR_PASSWORD','I')"
+            GetDatatable(sql)
 
             sql = "SELECT * from GENERALLOAD WHERE LINE=1 AND LOADED = 'Y'"
-            Dim dt As DataTable
+            Dim dt As DataTable = GetDatatable(sql)
 
         End If
     End Sub
@@ -271,9 +266,6 @@ Public Class Dn29
 
     End Sub
     Private Sub NewSampleBTn_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Dim btnStart As Object = Nothing
-        Dim SampleCount As Object = Nothing
-        Dim btnEnd As Object = Nothing
 
         If Not inDgima Then
             lblMessage.Text = "חייב להיות בדגימה כדי לתעד משקלים"
@@ -285,7 +277,6 @@ Public Class Dn29
 
         SampleCount.Value += 1
         btnStart.Enabled = True
-        Dim BtnClearWeight As Object = Nothing
         BtnClearWeight.Visible = True
         btnEnd.Visible = True
         RefreshGrid()
@@ -307,7 +298,7 @@ Public Class Dn29
             sql &= " INNER JOIN SERIAL S ON T.SERIAL = S.SERIAL WHERE "
             sql &= "D.DOCNO = '" & curDocno & "' AND S.SERIALNAME = '" & curSerialName & "' order by CAVITY"
 
-            Dim dt As DataTable
+            Dim dt As DataTable = GetDatatable(sql)
             Me.GridCurSerial.DataSource = dt
         End If
 
@@ -326,22 +317,24 @@ Public Class Dn29
         Try
             Dim sql As String
             sql = "DELETE FROM GENERALLOAD WHERE LINE > 0 "
+            GetDatatable(sql)
 
             sql = "insert into GENERALLOAD (RECORDTYPE, LINE, TEXT1) VALUES('1',1,'" _
                 & curDocno & "') "
+            GetDatatable(sql)
 
             sql = "insert into GENERALLOAD (RECORDTYPE, LINE, TEXT1, TEXT2,TEXT3,INT2) VALUES('2',2,'" _
                 & curPartName & "','" & curSerialName & "','Goods'," & sampleNum & ") "
+            GetDatatable(sql)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
     End Sub
 
     Private Sub GridCurSerial_CurrentCellChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim TextCustomerWeight As Object = Nothing
         If Me.GridCurSerial.CurrentRow.Index >= 0 And _
         Not newWeight Then
-            TextCustomerWeight.Value = Me.GridCurSerial.Item(1, Me.GridCurSerial.CurrentRow.Index).Value
+            TextCustomerWeight.Value = Me.GridCurSerial.Item(2, Me.GridCurSerial.CurrentRow.Index).Value
         End If
     End Sub
 
@@ -369,16 +362,16 @@ Public Class Dn29
 
         Public Function PasteLyrics() As Object
             Dim lyricsForm As New Form()
-            Dim textBox As Object = New Object()
+            Dim textBox As Object = New TextBox() With {.Multiline = True, .Dock = DockStyle.Fill}
             Dim text As String = textBox.Text
             Dim lyrics As String = ExtractLyrics(text)
             lyricsForm.Controls.Add(textBox)
             lyricsForm.Text = "Paste Lyrics"
             lyricsForm.Width = 600
             lyricsForm.Height = 400
-            Dim okButton As Object = New Object()
+            Dim okButton As Object = New Button() With {.Text = "OK", .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}
             lyricsForm.Controls.Add(okButton)
-            Dim cancelButton As Object = New Object()
+            Dim cancelButton As Object = New Button() With {.Text = "Cancel", .DialogResult = DialogResult.Cancel, .Dock = DockStyle.Bottom}
             lyricsForm.Controls.Add(cancelButton)
             If lyricsForm.ShowDialog() = DialogResult.OK Then
                 text = textBox.Text
@@ -401,9 +394,21 @@ Public Class Dn29
                     Console.WriteLine(trimmed)
                 End If
             Next
-            slide = New Object()
+            slide = New Slide()
             result = slide.AddLyricsToSlide(lyrics)
             Return result
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' A song slide that takes the lyrics blocks.
+    ''' </summary>
+    Public Class Slide
+        ''' <summary>
+        ''' Puts the blocks on the slide and gives its text, one blank line between blocks.
+        ''' </summary>
+        Public Function AddLyricsToSlide(ByVal lyrics As List(Of String)) As String
+            Return String.Join(Environment.NewLine & Environment.NewLine, lyrics)
         End Function
     End Class
 End Class

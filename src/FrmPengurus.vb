@@ -14,18 +14,16 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
     Dim newID As Integer
     Dim bmp As Bitmap
     Dim garis As New Label
-    Dim txtid, txtnama, txtnohp, txtpassword, txtalamat, txtemail, txtfoto, cmbrole As Object
-    Private ReadOnly cmbjabatan As Object
-    Private ReadOnly PictureBox2 As Object
     Private ReadOnly _logger As Object
     Private ReadOnly Guard As Object
 
     Public Sub New()
+        InitializeComponent()
+        tampildata()
+        IsiComboJabatan()
+        Sc()
+        GenerateNextID()
     End Sub
-
-    Public Property cmbstatus As Object
-
-    Public Property DataGridView1 As Object
 
     Public Property Name As String
         Get
@@ -147,7 +145,7 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
 
     Public Sub Koneksi()
         Try
-            conn = New SqlConnection("Server=dbserver.example;Database=dbzakat;Integrated Security=True;")
+            conn = New SqlConnection(My.Settings.ConnectionString)
             If conn.State = ConnectionState.Closed Then
                 conn.Open()
             End If
@@ -172,7 +170,7 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
     End Sub
 
     Private Sub GenerateNextID()
-        Dim conn As New SqlConnection("Data Source=dbserver.example;Initial Catalog=dbzakat;Integrated Security=True")
+        Dim conn As New SqlConnection(My.Settings.ConnectionString)
         Try
             conn.Open()
             Dim query As String = "SELECT ISNULL(MAX(id_user), 0) + 1 FROM tbuser"
@@ -191,7 +189,7 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
     Public Function GenerateNextPID() As Integer
         Dim nextID As Integer = 0
         If conn Is Nothing Then
-            conn = New SqlConnection("Data Source=dbserver.example; Initial Catalog =dbzakat;Integrated Security=True")
+            conn = New SqlConnection(My.Settings.ConnectionString)
         End If
         Try
             If conn.State = ConnectionState.Closed Then
@@ -365,7 +363,7 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
         End If
 
         Try
-            conn = New SqlConnection("Server=dbserver.example;Database=dbzakat;Integrated Security=True;")
+            conn = New SqlConnection(My.Settings.ConnectionString)
             conn.Open()
 
             Dim trans As SqlTransaction = conn.BeginTransaction()
@@ -501,6 +499,7 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
 
         ' Revert the height back to its original value
         DataGridView1.Height = temp
+        PrintDocument1.Print()
     End Sub
 
     Private Sub PrintDocument1_PrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)

@@ -9,6 +9,7 @@ Partial Public Class c3K6
     ''' failed check never run.
     ''' </summary>
     Sub Tc56()
+        enableControls(True)
         ' Only barcodes whose first character is 1, 5 or 2 are accepted.
         If Not (Mid(txtBarcodeInput.Text, 1, 1) = "1" Or Mid(txtBarcodeInput.Text, 1, 1) = "5" Or Mid(txtBarcodeInput.Text, 1, 1) = "2") Then
             MsgBox("יש להקליד ברקוד קרטון/גליל או משטח חלקי להשלמה")
@@ -151,7 +152,6 @@ Partial Public Class c3K6
 
         Select Case typeOfBarcode
             Case TYPEBARCODE.ROLL
-                Dim lblRemainValue As Object = Nothing
                 lblRemainValue.Text = Format(CDbl(moTable(0)("REMAIN_QUANT")), "##,##") & " קג || " & Format(CDbl(moTable(0)("REMAIN_PALS")), "#,##") & " גלילים"
 
 
@@ -260,7 +260,7 @@ Partial Public Class c3K6
                     numericRollLength.Focus()
                     ' If the roll sticker data cannot be loaded, the scan is abandoned even though
                     ' focus has already moved.
-                    If Not openFreshStickerTableAndFillData() Then
+                    If Not setPalleteData() Then
                         MsgBox("לא ניתן להשיג נתוני תווית משטח")
                         enableControls(False)
                         Exit Sub

@@ -66,9 +66,9 @@ Partial Public Class c3K6
 
     Public Sub clickLogPallet(sender As Object, e As EventArgs)
         ' When label data is missing, nothing is written or printed.
-        If Not getDataForPalletLabel() Then
+        If Not setPalleteData() Then
             MsgBox("לא ניתן להשיג נתוני תווית משטח")
-            clickOnCancel(False)
+            a5A0(False)
         Else
             palleteData.totalBoxes = lblAlredyBoxQnty.Text
             palleteData.palleteQnty = boxBarcode.qntyInNotFinishedPallet
@@ -197,7 +197,7 @@ Partial Public Class c3K6
             End If
             sw.Close()
             Dim copiesLabel As String = palleteData.labelCopies
-            Dim shell As Object = New Object()
+            Dim shell As Object = CreateObject("BarTender.Application")
             shell.CommandLine("\\192.168.1.1\renvador\btw540\MoReportLabels\" & bartendPath & " /PRN=""""/d=c:\RIT\btw.txt /p /c=" & copiesLabel)
             Dim btwcount As Integer = 0
 
@@ -220,7 +220,7 @@ Partial Public Class c3K6
     Private Sub textBox_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
         Select Case e.KeyCode
             Case Keys.Escape
-                clickOnCancel(False)
+                a5A0(False)
             Case Keys.Enter
                 NextControl_KeyDown(e, e)
         End Select

@@ -10,57 +10,17 @@ Partial Public Class c3K6
     Private lastBox As String = "0"
     Private lastBox_Serial As String = ""
     Private firstBox_Serial As String = ""
-    Private txtBarcodeInput As Object
-    Private lblStatus As Object
-    Private FULL_WEIGHT As Integer = 500
-    Private NumUpDownNumberOfBoxes As Object
+    Private FULL_WEIGHT As Double = 500
     Private isManager As Boolean
-    Private LogPallets As Object
-    Private txtPlusPAL As Object
     Private plusBox As Boolean
-    Private lblYITROT As Object
-    Private lblCancelYitrot As Object
-    Private bigbagQuant As Object
-    Private lblMoNumberValue As Object
     Private timeisWithinLimitsToReport As Boolean
-    Private lblRollStd As Object
-    Private lblLastPalName As Object
-    Private numericRollLength As Object
-    Private lblTotalValueADDPAL As Object
-    Private lblShift As Object
-    Private ReadOnly timerCurrentTime As Object
-    Private ReadOnly lblCurrentTime As Object
-    Private ReadOnly btnPrintCopy As Object
-    Private ReadOnly lblApproveYitrot As Object
-    Private ReadOnly lblFirstBox As Object
-    Private ReadOnly chBigbagFull As Object
-    Private ReadOnly lblRollCOEF As Object
-    Private ReadOnly lblLastTimeValue As Object
-    Private ReadOnly lblTotalValue As Object
-    Private ReadOnly lblROLLReq As Object
-    Private ReadOnly txtPlus As Object
-    Private ReadOnly lblRollPalLength As Object
-    Private ReadOnly NumUpDownNumberOfBoxesADDPAL As Object
-    Private ReadOnly chkTiyrotFlag As Object
-    Private ReadOnly btnReportAndPrint As Object
-    Private ReadOnly lblAlredyBoxQnty As Object
-    Private ReadOnly lblNewBoxQnty As Object
-    Private ReadOnly lblNewQnty As Object
-    Private ReadOnly checkbox_firstlastneeded As Object
-    Private ReadOnly CheckBox_FirstLastBox As Object
-    Private ReadOnly chkFlrInventory As Object
     Private ReadOnly PalNumber As String
-    Private ReadOnly lblLastBox_Meesege As Object
-    Private ReadOnly lblLastBox As Object
-    Property TYPEBARCODE As Object
-    Property typeOfBarcode As Object
-    Property boxBarcode As Object
+    Property typeOfBarcode As TYPEBARCODE
+    Property boxBarcode As New ScannedBarcode
     Property totalToReport As Object
-    Property palleteData As Object
+    Property palleteData As New PalleteLabel
     Private totalToPrint As Object
-    Private datetimeToReport As Object
-    Private lblWeightValue As Object
-    Private lblRollAlert As Object
+    Private datetimeToReport As New ReportDateTime
 
     ''' <summary>
     ''' Resets the reporting screen for the next goods entry. Passing True keeps the current
@@ -140,6 +100,19 @@ Partial Public Class c3K6
         lastBox = 0
         blocknow = Nothing
 
+    End Sub
+
+    ''' <summary>
+    ''' Turns the controls that report the scanned goods on or off.
+    ''' </summary>
+    Private Sub enableControls(ByVal enable As Boolean)
+        For Each reportControl As Control In {NumUpDownNumberOfBoxes, NumUpDownNumberOfBoxesADDPAL, numericRollLength, txtPlus, txtPlusPAL, btnReportAndPrint}
+            reportControl.Enabled = enable
+        Next
+    End Sub
+
+    Private Sub NextControl_KeyDown(sender As Object, e As KeyEventArgs)
+        SelectNextControl(ActiveControl, True, True, True, True)
     End Sub
 
 End Class

@@ -1,23 +1,6 @@
 Imports Jn63Krt
-Namespace Global.RotLabelPrint
-Partial Public Class ROTLabelPrintManager
-
-    Dim firstBox As String
-    Dim lastBox As String
-
-    Dim txtBarcodeInput As Object
-    Dim NumUpDownNumberOfBoxes As Object
-    Dim txtPlusPAL As Object
-    Dim lblRollStd As Object
-    Dim numericRollLength As Object
-    Dim lblTotalValueADDPAL As Object
-    Private ReadOnly lblTotalValue As Object
-    Private ReadOnly txtPlus As Object
-    Private ReadOnly NumUpDownNumberOfBoxesADDPAL As Object
-    Private ReadOnly lblNewQnty As Object
-    Dim datetimeToReport As Object
-    Dim lblWeightValue As Object
-    Dim lblRollAlert As Object
+Namespace Global.Jn63Krt
+Partial Public Class c3K6
 
     Private Sub numericRollLength_KeyPress(sender As Object, e As System.Windows.Forms.KeyEventArgs)
 
@@ -58,8 +41,8 @@ Partial Public Class ROTLabelPrintManager
     End Sub
     Private Sub txtBarcodeinput_KeyUp(sender As Object, e As KeyEventArgs)
 
-        If e.KeyCode = Keys.Escape Then escape(False)
-        If e.KeyCode = Keys.Enter Then txtBarcodeInput_KeyPress(e, e)
+        If e.KeyCode = Keys.Escape Then a5A0(False)
+        If e.KeyCode = Keys.Enter Then Tc56()
 
     End Sub
     Private Sub txtPlusPAL_Leave(sender As Object, e As EventArgs)
@@ -75,7 +58,7 @@ Partial Public Class ROTLabelPrintManager
 
         Dim query As String = "SELECT * FROM VIEW_PALLETE_LABEL_DATA WHERE MONUMBER='" & boxBarcode.moNumber & "'"
 
-        Dim data As DataTable
+        Dim data As DataTable = GetDatatable(query)
 
 
         If data.Rows.Count = 0 Then
@@ -152,7 +135,7 @@ Partial Public Class ROTLabelPrintManager
 
             Dim queryIsEnglish As String = "SELECT * FROM ROTL_ISMOENGLISH WHERE SERIALNAME='" & data(0)("MONUMBER") & "'"
 
-            Dim dataIsEnglish As DataTable
+            Dim dataIsEnglish As DataTable = GetDatatable(queryIsEnglish)
 
             If dataIsEnglish.Rows.Count = 0 Then
                 palleteData.customerItemNumber = ""
@@ -181,9 +164,9 @@ Partial Public Class ROTLabelPrintManager
     End Function
     Sub txtForEZbarcode(ByVal txt As String)
 
-        escape(False)
+        a5A0(False)
         txtBarcodeInput.Text = txt
-        readBarcodeInput()
+        Tc56()
 
     End Sub
 End Class
