@@ -40,6 +40,7 @@ Public Class ConstructionSiteManagerTests
             Assert.IsNull(manager.GetProjectEstimatedCompletion())
             Dim reminders = ConsoleOf(AddressOf manager.ScheduleWorkerTasks)
             Assert.AreEqual(600, manager.CalculateTotalWorkingMinutesRemaining())
+            Assert.AreEqual("STABLE", manager.EvaluateProjectHealth())
             CollectionAssert.AreEqual({1, 3, 5, 7, 9}.Select(Function(id) $"Worker ID {id} is unavailable."), dialogs.Texts)
             StringAssert.Contains("Reminder: Task 'Task10' starts at", reminders)
             Assert.AreEqual(5, reminders.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Length)

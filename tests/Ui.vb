@@ -19,13 +19,16 @@ Public Class Dialogs
     End Sub
 
     Private Sub AnswerOpenDialogs() Handles pollTimer.Tick
-        For Each dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
+        For Each dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible AndAlso f.DialogResult = DialogResult.None).ToList()
             Dim messageField = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             Dim reply As Object = If(answers.Count > 0, answers.Dequeue(), DialogResult.OK)
-            Dim textBox = AllControls(dialog).OfType(Of TextBox).FirstOrDefault()
             Texts.Add(If(messageField IsNot Nothing, messageField.GetValue(dialog), String.Join(" ", AllControls(dialog).OfType(Of Label).Select(Function(l) l.Text))))
             If TypeOf reply Is String Then
-                textBox.Text = reply
+                AllControls(dialog).First(Function(c) c.Visible AndAlso (TypeOf c Is TextBox OrElse TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle <> ComboBoxStyle.DropDownList)).Text = reply
+                If dialog.AcceptButton IsNot Nothing Then
+                    dialog.AcceptButton.PerformClick()
+                    Continue For
+                End If
                 reply = DialogResult.OK
             End If
             dialog.DialogResult = reply
