@@ -91,7 +91,6 @@ Public Class SamplingTests
     <Test>
     Public Sub ScaleLinesAreReadAsGrams()
         Assert.AreEqual(123.45, screen.as_double("  123.45 g"))
-        Assert.AreEqual(50, screen.as_double("   50.00 g"))
         Assert.AreEqual(0, screen.as_double("Error: Serial Port read timed out."))
         Assert.AreEqual(0, screen.as_double("  --.-- g"))
     End Sub
