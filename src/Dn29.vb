@@ -332,7 +332,7 @@ Public Class Dn29
     End Sub
 
     Private Sub GridCurSerial_CurrentCellChanged(ByVal sender As Object, ByVal e As EventArgs)
-        If Me.GridCurSerial.CurrentRow.Index >= 0 And _
+        If Me.GridCurSerial.CurrentRow IsNot Nothing AndAlso _
         Not newWeight Then
             TextCustomerWeight.Value = Me.GridCurSerial.Item(2, Me.GridCurSerial.CurrentRow.Index).Value
         End If

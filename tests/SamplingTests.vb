@@ -114,6 +114,12 @@ Public Class SamplingTests
         Assert.AreEqual(Color.LightGreen, screen.GridCurSerial.Rows(0).DefaultCellStyle.BackColor)
         Assert.AreEqual(Color.LightPink, screen.GridCurSerial.Rows(1).DefaultCellStyle.BackColor)
         Assert.AreEqual("(2) - 2", Scalar("SELECT ID FROM ROTL_T ORDER BY ID DESC"))
+        screen.NewSampleBTn.PerformClick()
+        screen.NewSampleBTn.PerformClick()
+        Assert.AreEqual(4, screen.SampleCount.Value)
+        Assert.AreEqual(3, Scalar("SELECT INT2 FROM GENERALLOAD WHERE LINE = 2"))
+        Assert.AreEqual(2, screen.GridCurSerial.Rows.Count)
+        Assert.IsTrue(screen.Visible)
 
         screen.GridCurSerial.CurrentCell = screen.GridCurSerial.Rows(1).Cells(0)
         Assert.AreEqual(53, screen.TextCustomerWeight.Value)
