@@ -11,7 +11,7 @@ Public Class ClientesManagementView
             ' Reloading replaces the full list, so the search filter stays in step after create,
             ' update or delete.
             listaClientesCompleta = negocio.ObtenerDatos()
-            DataGridView1.DataSource = listaClientesCompleta
+            DataGridView1.DataSource = New System.ComponentModel.BindingList(Of EntidadCliente)(listaClientesCompleta)
 
             ' Columns come from the data source, so Id is made read-only only when that column
             ' exists.
@@ -149,7 +149,7 @@ Public Class ClientesManagementView
 
         ' An empty filter puts the full list back instead of filtering.
         If filtro = "" Then
-            DataGridView1.DataSource = listaClientesCompleta
+            DataGridView1.DataSource = New System.ComponentModel.BindingList(Of EntidadCliente)(listaClientesCompleta)
             Return
         End If
 
@@ -166,7 +166,7 @@ Public Class ClientesManagementView
         Next
 
         ' A new list is bound to the grid, so the full list is left unchanged.
-        DataGridView1.DataSource = clientes_filtrados
+        DataGridView1.DataSource = New System.ComponentModel.BindingList(Of EntidadCliente)(clientes_filtrados)
     End Sub
 
     Private Sub ClientesForm_Load(sender As Object, e As EventArgs)

@@ -16,9 +16,9 @@ Public Class ClientesTests
         GetDatatable("DELETE FROM Clientes WHERE Id > 3")
     End Sub
 
-    Private ReadOnly Property Shown As List(Of EntidadCliente)
+    Private ReadOnly Property Shown As IList(Of EntidadCliente)
         Get
-            Return CType(screen.DataGridView1.DataSource, List(Of EntidadCliente))
+            Return CType(screen.DataGridView1.DataSource, IList(Of EntidadCliente))
         End Get
     End Property
 
@@ -38,6 +38,14 @@ Public Class ClientesTests
         row.Cells("Cliente").Selected = True
         Return row
     End Function
+
+    ' Types into a cell of the client's row as a user does, through the cell's editing control.
+    Private Sub TypeInto(name As String, column As String, text As String)
+        screen.DataGridView1.EndEdit()
+        screen.DataGridView1.CurrentCell = SelectRowOf(name).Cells(column)
+        Assert.IsTrue(screen.DataGridView1.BeginEdit(True), "the cell enters edit mode")
+        screen.DataGridView1.EditingControl.Text = text
+    End Sub
 
     <Test>
     Public Sub OpensWithAllClientsAndAReadOnlyId()
@@ -62,18 +70,18 @@ Public Class ClientesTests
     <Test>
     Public Sub SelectedRowIsModifiedWhenConfirmed()
         Create("Dora", "1", "dora@example.com")
-        SelectRowOf("Dora").Cells("Telefono").Value = "222"
+        TypeInto("Dora", "Telefono", "222")
         Using dialogs As New Dialogs(DialogResult.No)
             screen.BtnModificarDatos.PerformClick()
         End Using
         Assert.AreEqual("1", Scalar("SELECT Telefono FROM Clientes WHERE Cliente = 'Dora'"))
-        SelectRowOf("Dora").Cells("Telefono").Value = "333"
+        TypeInto("Dora", "Telefono", "333")
         Using dialogs As New Dialogs(DialogResult.Yes)
             screen.BtnModificarDatos.PerformClick()
             StringAssert.StartsWith("¿Deseás modificar los datos del cliente con ID 4?", dialogs.Texts(0))
         End Using
         Assert.AreEqual("333", Scalar("SELECT Telefono FROM Clientes WHERE Cliente = 'Dora'"))
-        SelectRowOf("Dora").Cells("Correo").Value = " "
+        TypeInto("Dora", "Correo", " ")
         Using dialogs As New Dialogs()
             screen.BtnModificarDatos.PerformClick()
             CollectionAssert.AreEqual({"Por favor, completa todos los campos antes de modificar."}, dialogs.Texts)
