@@ -1,7 +1,7 @@
 ' A stand-in SQL Server for this project's tests and tries: it speaks TDS over loopback and hands
 ' each statement to a SQLite file through Mono.Data.Sqlite.
 '   mono SqlServer.exe <port> <database-file> [sql-file ...]
-' makes the database file afresh, runs the sql files (plain SQLite scripts) in order, then serves
+' makes the database file afresh, runs the sql files in order through SqlText's Rewrite, then serves
 ' 127.0.0.1:<port> until it is killed, one thread and one SQLite connection for each client.
 Module Program
 
@@ -16,7 +16,7 @@ Module Program
         Using connection As SqliteConnection = OpenDatabase(databaseFile)
             Execute(connection, "PRAGMA journal_mode=WAL")
             For index As Integer = 2 To args.Length - 1
-                Execute(connection, File.ReadAllText(args(index)))
+                Execute(connection, Rewrite(File.ReadAllText(args(index))))
             Next
         End Using
 

@@ -6,6 +6,7 @@ Module SqlText
     Public Function Rewrite(ByVal sql As String) As String
         sql = Regex.Replace(sql, "\bsystem\.dbo\.|\[dbo\]\.|\bdbo\.", "", RegexOptions.IgnoreCase)
         sql = Regex.Replace(sql, "\bISNULL\s*\(", "IFNULL(", RegexOptions.IgnoreCase)
+        sql = Regex.Replace(sql, "\bINT\s+IDENTITY\s+PRIMARY\s+KEY\b", "INTEGER PRIMARY KEY", RegexOptions.IgnoreCase)
         sql = ConvertToCast(sql)
         sql = Regex.Replace(sql, "^\s*ALTER\s+VIEW\s+\[?(\w+)\]?\s+AS\b", "DROP VIEW IF EXISTS $1; CREATE VIEW $1 AS", RegexOptions.IgnoreCase)
 
