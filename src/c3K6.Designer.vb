@@ -28,9 +28,6 @@ Partial Class c3K6
         Me.btnPrintCopy = New System.Windows.Forms.Button()
         Me.chkTiyrotFlag = New System.Windows.Forms.CheckBox()
         Me.chBigbagFull = New System.Windows.Forms.CheckBox()
-        Me.checkbox_firstlastneeded = New System.Windows.Forms.CheckBox()
-        Me.CheckBox_FirstLastBox = New System.Windows.Forms.CheckBox()
-        Me.chkFlrInventory = New System.Windows.Forms.CheckBox()
         Me.bigbagQuant = New System.Windows.Forms.NumericUpDown()
         Me.lblStatus = New System.Windows.Forms.Label()
         Me.lblMoNumberValue = New System.Windows.Forms.Label()
@@ -42,15 +39,12 @@ Partial Class c3K6
         Me.lblRemainValue = New System.Windows.Forms.Label()
         Me.lblRollStd = New System.Windows.Forms.Label()
         Me.lblFirstBox = New System.Windows.Forms.Label()
-        Me.lblLastBox = New System.Windows.Forms.Label()
-        Me.lblLastBox_Meesege = New System.Windows.Forms.Label()
         Me.lblCurrentTime = New System.Windows.Forms.Label()
         Me.lblShift = New System.Windows.Forms.Label()
         Me.lblWeightValue = New System.Windows.Forms.Label()
         Me.lblRollAlert = New System.Windows.Forms.Label()
         Me.lblTotalValueADDPAL = New System.Windows.Forms.Label()
         Me.lblNewQnty = New System.Windows.Forms.Label()
-        Me.lblNewBoxQnty = New System.Windows.Forms.Label()
         Me.lblAlredyBoxQnty = New System.Windows.Forms.Label()
         Me.lblRollPalLength = New System.Windows.Forms.Label()
         Me.lblYITROT = New System.Windows.Forms.Label()
@@ -108,21 +102,6 @@ Partial Class c3K6
         Me.chBigbagFull.Size = New System.Drawing.Size(200, 26)
         Me.chBigbagFull.TabIndex = 9
         Me.chBigbagFull.Text = "ביגבג מלא"
-        Me.checkbox_firstlastneeded.Location = New System.Drawing.Point(600, 76)
-        Me.checkbox_firstlastneeded.Name = "checkbox_firstlastneeded"
-        Me.checkbox_firstlastneeded.Size = New System.Drawing.Size(200, 26)
-        Me.checkbox_firstlastneeded.TabIndex = 10
-        Me.checkbox_firstlastneeded.Text = "נדרש ראשון/אחרון"
-        Me.CheckBox_FirstLastBox.Location = New System.Drawing.Point(600, 108)
-        Me.CheckBox_FirstLastBox.Name = "CheckBox_FirstLastBox"
-        Me.CheckBox_FirstLastBox.Size = New System.Drawing.Size(200, 26)
-        Me.CheckBox_FirstLastBox.TabIndex = 11
-        Me.CheckBox_FirstLastBox.Text = "קרטון ראשון/אחרון"
-        Me.chkFlrInventory.Location = New System.Drawing.Point(600, 140)
-        Me.chkFlrInventory.Name = "chkFlrInventory"
-        Me.chkFlrInventory.Size = New System.Drawing.Size(200, 26)
-        Me.chkFlrInventory.TabIndex = 12
-        Me.chkFlrInventory.Text = "מלאי רצפה"
         Me.bigbagQuant.Location = New System.Drawing.Point(330, 364)
         Me.bigbagQuant.Name = "bigbagQuant"
         Me.bigbagQuant.Size = New System.Drawing.Size(250, 26)
@@ -162,12 +141,6 @@ Partial Class c3K6
         Me.lblFirstBox.Name = "lblFirstBox"
         Me.lblFirstBox.Size = New System.Drawing.Size(250, 26)
         Me.lblFirstBox.Text = "0"
-        Me.lblLastBox.Location = New System.Drawing.Point(12, 364)
-        Me.lblLastBox.Name = "lblLastBox"
-        Me.lblLastBox.Size = New System.Drawing.Size(250, 26)
-        Me.lblLastBox_Meesege.Location = New System.Drawing.Point(12, 396)
-        Me.lblLastBox_Meesege.Name = "lblLastBox_Meesege"
-        Me.lblLastBox_Meesege.Size = New System.Drawing.Size(250, 26)
         Me.lblCurrentTime.Location = New System.Drawing.Point(12, 428)
         Me.lblCurrentTime.Name = "lblCurrentTime"
         Me.lblCurrentTime.Size = New System.Drawing.Size(250, 26)
@@ -189,9 +162,6 @@ Partial Class c3K6
         Me.lblNewQnty.Name = "lblNewQnty"
         Me.lblNewQnty.Size = New System.Drawing.Size(250, 26)
         Me.lblNewQnty.Text = "0"
-        Me.lblNewBoxQnty.Location = New System.Drawing.Point(330, 300)
-        Me.lblNewBoxQnty.Name = "lblNewBoxQnty"
-        Me.lblNewBoxQnty.Size = New System.Drawing.Size(250, 26)
         Me.lblAlredyBoxQnty.Location = New System.Drawing.Point(330, 332)
         Me.lblAlredyBoxQnty.Name = "lblAlredyBoxQnty"
         Me.lblAlredyBoxQnty.Size = New System.Drawing.Size(250, 26)
@@ -227,9 +197,6 @@ Partial Class c3K6
         Me.Controls.Add(Me.btnPrintCopy)
         Me.Controls.Add(Me.chkTiyrotFlag)
         Me.Controls.Add(Me.chBigbagFull)
-        Me.Controls.Add(Me.checkbox_firstlastneeded)
-        Me.Controls.Add(Me.CheckBox_FirstLastBox)
-        Me.Controls.Add(Me.chkFlrInventory)
         Me.Controls.Add(Me.bigbagQuant)
         Me.Controls.Add(Me.lblStatus)
         Me.Controls.Add(Me.lblMoNumberValue)
@@ -241,15 +208,12 @@ Partial Class c3K6
         Me.Controls.Add(Me.lblRemainValue)
         Me.Controls.Add(Me.lblRollStd)
         Me.Controls.Add(Me.lblFirstBox)
-        Me.Controls.Add(Me.lblLastBox)
-        Me.Controls.Add(Me.lblLastBox_Meesege)
         Me.Controls.Add(Me.lblCurrentTime)
         Me.Controls.Add(Me.lblShift)
         Me.Controls.Add(Me.lblWeightValue)
         Me.Controls.Add(Me.lblRollAlert)
         Me.Controls.Add(Me.lblTotalValueADDPAL)
         Me.Controls.Add(Me.lblNewQnty)
-        Me.Controls.Add(Me.lblNewBoxQnty)
         Me.Controls.Add(Me.lblAlredyBoxQnty)
         Me.Controls.Add(Me.lblRollPalLength)
         Me.Controls.Add(Me.lblYITROT)
@@ -281,9 +245,6 @@ Partial Class c3K6
     Friend WithEvents btnPrintCopy As System.Windows.Forms.Button
     Friend WithEvents chkTiyrotFlag As System.Windows.Forms.CheckBox
     Friend WithEvents chBigbagFull As System.Windows.Forms.CheckBox
-    Friend WithEvents checkbox_firstlastneeded As System.Windows.Forms.CheckBox
-    Friend WithEvents CheckBox_FirstLastBox As System.Windows.Forms.CheckBox
-    Friend WithEvents chkFlrInventory As System.Windows.Forms.CheckBox
     Friend WithEvents bigbagQuant As System.Windows.Forms.NumericUpDown
     Friend WithEvents lblStatus As System.Windows.Forms.Label
     Friend WithEvents lblMoNumberValue As System.Windows.Forms.Label
@@ -295,15 +256,12 @@ Partial Class c3K6
     Friend WithEvents lblRemainValue As System.Windows.Forms.Label
     Friend WithEvents lblRollStd As System.Windows.Forms.Label
     Friend WithEvents lblFirstBox As System.Windows.Forms.Label
-    Friend WithEvents lblLastBox As System.Windows.Forms.Label
-    Friend WithEvents lblLastBox_Meesege As System.Windows.Forms.Label
     Friend WithEvents lblCurrentTime As System.Windows.Forms.Label
     Friend WithEvents lblShift As System.Windows.Forms.Label
     Friend WithEvents lblWeightValue As System.Windows.Forms.Label
     Friend WithEvents lblRollAlert As System.Windows.Forms.Label
     Friend WithEvents lblTotalValueADDPAL As System.Windows.Forms.Label
     Friend WithEvents lblNewQnty As System.Windows.Forms.Label
-    Friend WithEvents lblNewBoxQnty As System.Windows.Forms.Label
     Friend WithEvents lblAlredyBoxQnty As System.Windows.Forms.Label
     Friend WithEvents lblRollPalLength As System.Windows.Forms.Label
     Friend WithEvents lblYITROT As System.Windows.Forms.Label

@@ -14,7 +14,13 @@ Partial Public Class c3K6
     Private isManager As Boolean
     Private plusBox As Boolean
     Private timeisWithinLimitsToReport As Boolean
+    Private ReadOnly lblNewBoxQnty As Object
+    Private ReadOnly checkbox_firstlastneeded As Object
+    Private ReadOnly CheckBox_FirstLastBox As Object
+    Private ReadOnly chkFlrInventory As Object
     Private ReadOnly PalNumber As String
+    Private ReadOnly lblLastBox_Meesege As Object
+    Private ReadOnly lblLastBox As Object
     Property typeOfBarcode As TYPEBARCODE
     Property boxBarcode As New ScannedBarcode
     Property totalToReport As Object
