@@ -58,7 +58,9 @@ Public Class FloorTests
         Assert.AreEqual("1.G24001.1", screen.barcode)
         Dim reporting = Jn63Krt.My.MyProject.Forms.c3K6
         Assert.AreEqual("G24001", reporting.lblMoNumberValue.Text)
+        Assert.AreEqual("1.G24001.1", reporting.txtBarcodeInput.Text)
         Assert.AreEqual(TYPEBARCODE.SHRED, reporting.typeOfBarcode)
+        Assert.AreEqual("G1/1", reporting.lblLastPalName.Text)
         reporting.Close()
     End Sub
 

@@ -153,13 +153,6 @@ Public Class ReportingTests
     End Sub
 
     <Test>
-    Public Sub ShredWorkOrderCountsAsOneUnit()
-        Assert.IsEmpty(Scan("1.G24001.1"))
-        Assert.AreEqual(TYPEBARCODE.SHRED, screen.typeOfBarcode)
-        Assert.AreEqual("G1/1", screen.lblLastPalName.Text)
-    End Sub
-
-    <Test>
     Public Sub LeavingThePalletSurplusEmptyPutsZero()
         screen.txtPlusPAL.Text = "abc"
         screen.lblNewQnty.Text = ""
@@ -248,13 +241,6 @@ Public Class ReportingTests
         End Using
         Assert.AreEqual(printedBefore, If(File.Exists("BarTender.log"), File.ReadAllLines("BarTender.log").Length, 0))
         Assert.IsTrue(screen.txtBarcodeInput.Enabled)
-    End Sub
-
-    <Test>
-    Public Sub BarcodeHandedInIsReadAsScanned()
-        screen.txtForEZbarcode("1.SR1001.1500")
-        Assert.AreEqual("1.SR1001.1500", screen.txtBarcodeInput.Text)
-        Assert.AreEqual("SR1001", screen.lblMoNumberValue.Text)
     End Sub
 
 End Class
