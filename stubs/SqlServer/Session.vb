@@ -3,9 +3,8 @@
 ' its own SQLite connection, and maps the transaction manager requests onto SQLite transactions.
 Public Class Session
 
-    ' SQL_Latin1_General_CP1_CI_AS; its varchar text is code page 1252.
+    ' SQL_Latin1_General_CP1_CI_AS
     Private Shared ReadOnly Collation As Byte() = {&H9, &H4, &HD0, &H0, &H34}
-    Private Shared ReadOnly Latin As Encoding = Encoding.GetEncoding(1252)
     Private Shared lastSpid As Integer = 50
     Private Shared lastTransaction As Long = 0
 
@@ -13,7 +12,6 @@ Public Class Session
     Private Const DoneMore As Integer = &H1
     Private Const DoneError As Integer = &H2
     Private Const DoneCount As Integer = &H10
-    Private Const DoneAttention As Integer = &H20
 
     Private ReadOnly client As TcpClient
     Private ReadOnly network As NetworkStream
@@ -35,14 +33,8 @@ Public Class Session
         Try
             Do
                 Dim type As Integer
-                Dim status As Integer
-                Dim message As Byte() = ReadMessage(type, status)
+                Dim message As Byte() = ReadMessage(type)
                 If message Is Nothing Then Exit Do
-                ' A pooled connection used again comes with "reset connection": its transaction ends.
-                If (status And &H8) <> 0 AndAlso transaction <> 0 Then
-                    Program.Execute(database, "ROLLBACK")
-                    transaction = 0
-                End If
                 Select Case type
                     Case &H12
                         PreLogin()
@@ -54,8 +46,6 @@ Public Class Session
                         Rpc(message)
                     Case &HE
                         TransactionRequest(message)
-                    Case &H6
-                        WriteDone(&HFD, DoneAttention, 0, 0)
                 End Select
                 Send()
             Loop
@@ -70,13 +60,12 @@ Public Class Session
     End Sub
 
     ' One request: the payloads of its packets up to the one marked end of message.
-    Private Function ReadMessage(ByRef type As Integer, ByRef status As Integer) As Byte()
+    Private Function ReadMessage(ByRef type As Integer) As Byte()
         Dim message As New MemoryStream
         Dim header(7) As Byte
         Do
             If Not ReadFully(header) Then Return Nothing
             type = header(0)
-            If message.Length = 0 Then status = header(1)
             Dim payload(header(2) * 256 + header(3) - 8 - 1) As Byte
             If Not ReadFully(payload) Then Return Nothing
             message.Write(payload, 0, payload.Length)
@@ -146,7 +135,6 @@ Public Class Session
     Private Sub Login(ByVal message As Byte())
         Dim requestedSize As Integer = BitConverter.ToInt32(message, 8)
         Dim databaseName As String = Encoding.Unicode.GetString(message, BitConverter.ToUInt16(message, 68), BitConverter.ToUInt16(message, 70) * 2)
-        If databaseName = "" Then databaseName = "master"
 
         WriteEnvChange(1, databaseName, "master")
         WriteEnvChange(7, Collation, New Byte() {})
@@ -157,12 +145,10 @@ Public Class Session
         w.Write(New Byte() {&H74, &H0, &H0, &H4})
         WriteBVarChar(programName)
         w.Write(New Byte() {16, 0, 0, 0})
-        If requestedSize >= 512 Then
-            WriteEnvChange(4, requestedSize.ToString(), packetSize.ToString())
-        End If
+        WriteEnvChange(4, requestedSize.ToString(), packetSize.ToString())
         WriteDone(&HFD, DoneFinal, 0, 0)
         Send()
-        If requestedSize >= 512 Then packetSize = requestedSize
+        packetSize = requestedSize
     End Sub
 
     ' A SQL batch: ALL_HEADERS, then the text.
@@ -172,17 +158,11 @@ Public Class Session
         Execute(sql, New List(Of KeyValuePair(Of String, Object)), False)
     End Sub
 
-    ' An RPC: sp_executesql with the statement, the parameter declarations and the parameters.
+    ' An RPC: sp_executesql (procedure id 10) with the statement, the parameter declarations and the parameters.
     Private Sub Rpc(ByVal message As Byte())
         Dim r As New BinaryReader(New MemoryStream(message))
-        r.BaseStream.Position = r.ReadInt32()
-        Dim nameLength As Integer = r.ReadUInt16()
-        Dim procedure As String
-        If nameLength = &HFFFF Then
-            procedure = "#" & r.ReadUInt16()
-        Else
-            procedure = Encoding.Unicode.GetString(r.ReadBytes(nameLength * 2))
-        End If
+        r.BaseStream.Position = r.ReadInt32() + 2
+        Dim procedure As Integer = r.ReadUInt16()
         r.ReadUInt16()
 
         Dim values As New List(Of KeyValuePair(Of String, Object))
@@ -192,8 +172,8 @@ Public Class Session
                 r.ReadByte()
                 values.Add(New KeyValuePair(Of String, Object)(name, ReadValue(r)))
             Loop
-            If procedure <> "#10" AndAlso Not procedure.ToLower().EndsWith("sp_executesql") Then
-                Throw New NotSupportedException("The stand-in SQL Server runs only sp_executesql, not " & procedure)
+            If procedure <> 10 Then
+                Throw New NotSupportedException("The stand-in SQL Server runs only sp_executesql, not procedure " & procedure)
             End If
         Catch ex As Exception
             WriteError(ex.Message)
@@ -211,51 +191,20 @@ Public Class Session
     Private Function ReadValue(ByVal r As BinaryReader) As Object
         Dim type As Byte = r.ReadByte()
         Select Case type
-            Case &H26, &H68, &H6D, &H6F
-                ' INTN, BITN, FLTN, DATETIMN
+            Case &H26
+                ' INTN of an Integer
                 r.ReadByte()
-                Dim length As Integer = r.ReadByte()
-                If length = 0 Then Return DBNull.Value
-                Dim data As Byte() = r.ReadBytes(length)
-                If type = &H68 Then Return data(0) <> 0
-                If type = &H6D Then Return If(length = 4, CDbl(BitConverter.ToSingle(data, 0)), BitConverter.ToDouble(data, 0))
-                If type = &H6F Then
-                    Dim day As New DateTime(1900, 1, 1)
-                    If length = 4 Then Return SqliteDate(day.AddDays(BitConverter.ToUInt16(data, 0)).AddMinutes(BitConverter.ToUInt16(data, 2)))
-                    Return SqliteDate(day.AddDays(BitConverter.ToInt32(data, 0)).AddMilliseconds(BitConverter.ToUInt32(data, 4) * 10.0 / 3.0))
-                End If
-                Select Case length
-                    Case 1
-                        Return CInt(data(0))
-                    Case 2
-                        Return CInt(BitConverter.ToInt16(data, 0))
-                    Case 4
-                        Return BitConverter.ToInt32(data, 0)
-                    Case Else
-                        Return BitConverter.ToInt64(data, 0)
-                End Select
-            Case &H6A, &H6C
-                ' DECIMALN, NUMERICN: kept as a double, like the FLOAT columns
-                r.ReadByte()
-                r.ReadByte()
-                Dim scale As Byte = r.ReadByte()
-                Dim length As Integer = r.ReadByte()
-                If length = 0 Then Return DBNull.Value
-                Dim positive As Boolean = r.ReadByte() = 1
-                Dim data(15) As Byte
-                Array.Copy(r.ReadBytes(length - 1), data, length - 1)
-                Return CDbl(New Decimal(BitConverter.ToInt32(data, 0), BitConverter.ToInt32(data, 4), BitConverter.ToInt32(data, 8), Not positive, scale))
-            Case &HE7, &HEF, &HA7, &HAF, &HA5, &HAD
-                ' NVARCHAR, NCHAR, VARCHAR, CHAR, VARBINARY, BINARY; a maximum length of FFFF means PLP
+                Return BitConverter.ToInt32(r.ReadBytes(r.ReadByte()), 0)
+            Case &HE7, &HA5
+                ' NVARCHAR, VARBINARY; a maximum length of FFFF means PLP
                 Dim maxLength As Integer = r.ReadUInt16()
-                If type <> &HA5 AndAlso type <> &HAD Then r.ReadBytes(5)
+                If type = &HE7 Then r.ReadBytes(5)
                 If maxLength = &HFFFF Then Return Decode(type, ReadPlp(r))
                 Dim length As Integer = r.ReadUInt16()
                 Return Decode(type, If(length = &HFFFF, Nothing, r.ReadBytes(length)))
-            Case &H22, &H23, &H63
-                ' IMAGE, TEXT, NTEXT
+            Case &H22
+                ' IMAGE
                 r.ReadInt32()
-                If type <> &H22 Then r.ReadBytes(5)
                 Dim length As Integer = r.ReadInt32()
                 Return Decode(type, If(length = -1, Nothing, r.ReadBytes(length)))
             Case Else
@@ -276,18 +225,8 @@ Public Class Session
 
     Private Function Decode(ByVal type As Byte, ByVal data As Byte()) As Object
         If data Is Nothing Then Return DBNull.Value
-        Select Case type
-            Case &HE7, &HEF, &H63
-                Return Encoding.Unicode.GetString(data)
-            Case &HA7, &HAF, &H23
-                Return Latin.GetString(data)
-            Case Else
-                Return data
-        End Select
-    End Function
-
-    Private Function SqliteDate(ByVal value As DateTime) As String
-        Return value.ToString("yyyy-MM-dd HH:mm:ss.FFF", CultureInfo.InvariantCulture)
+        If type = &HE7 Then Return Encoding.Unicode.GetString(data)
+        Return data
     End Function
 
     ' Transaction manager requests: begin, commit and roll back a transaction.
@@ -316,17 +255,7 @@ Public Class Session
     ' Runs the statements of a batch, or of an sp_executesql call (inProcedure), one after the other.
     Private Sub Execute(ByVal sql As String, ByVal parameters As List(Of KeyValuePair(Of String, Object)), ByVal inProcedure As Boolean)
         Dim doneToken As Integer = If(inProcedure, &HFF, &HFD)
-        Dim statements As List(Of String)
-        Try
-            statements = Split(Rewrite(sql))
-        Catch ex As Exception
-            WriteError(ex.Message)
-            WriteDone(doneToken, DoneError Or If(inProcedure, DoneMore, DoneFinal), 0, 0)
-            Return
-        End Try
-        If statements.Count = 0 Then
-            WriteDone(doneToken, If(inProcedure, DoneMore, DoneFinal), 0, 0)
-        End If
+        Dim statements As List(Of String) = Split(Rewrite(sql))
         For index As Integer = 0 To statements.Count - 1
             Dim more As Integer = If(inProcedure OrElse index < statements.Count - 1, DoneMore, DoneFinal)
             Try
@@ -346,7 +275,7 @@ Public Class Session
         Select Case verb
             Case "SELECT"
                 command = &HC1
-            Case "INSERT", "REPLACE"
+            Case "INSERT"
                 command = &HC3
             Case "DELETE"
                 command = &HC4
@@ -392,42 +321,30 @@ Public Class Session
 
     ' The kinds of column that the stand-in sends.
     Private Enum Kind
-        None
         Int4
         Int8
         Float
-        Bit
         Time
         Binary
         Text
     End Enum
 
     Private Function KindOf(ByVal type As Type) As Kind
-        If type Is GetType(Integer) OrElse type Is GetType(Short) OrElse type Is GetType(Byte) OrElse type Is GetType(SByte) OrElse type Is GetType(UShort) Then Return Kind.Int4
-        If type Is GetType(Long) OrElse type Is GetType(UInteger) OrElse type Is GetType(ULong) Then Return Kind.Int8
-        If type Is GetType(Double) OrElse type Is GetType(Single) OrElse type Is GetType(Decimal) Then Return Kind.Float
-        If type Is GetType(Boolean) Then Return Kind.Bit
+        If type Is GetType(Integer) Then Return Kind.Int4
+        If type Is GetType(Long) Then Return Kind.Int8
+        If type Is GetType(Double) Then Return Kind.Float
         If type Is GetType(DateTime) Then Return Kind.Time
         If type Is GetType(Byte()) Then Return Kind.Binary
         Return Kind.Text
     End Function
 
-    ' COLMETADATA and a ROW for each row; each column's kind comes from its values, else from its declared type.
+    ' COLMETADATA and a ROW for each row; each column's kind comes from its first value, else from its declared type.
     Private Sub WriteRows(ByVal names As List(Of String), ByVal declared As List(Of Type), ByVal rows As List(Of Object()))
         Dim kinds(names.Count - 1) As Kind
         For column As Integer = 0 To names.Count - 1
-            For Each row As Object() In rows
-                If row(column) Is DBNull.Value OrElse row(column) Is Nothing Then Continue For
-                Dim valueKind As Kind = KindOf(row(column).GetType())
-                If kinds(column) = Kind.None OrElse kinds(column) = valueKind Then
-                    kinds(column) = valueKind
-                ElseIf kinds(column) <= Kind.Float AndAlso valueKind <= Kind.Float Then
-                    kinds(column) = CType(Math.Max(kinds(column), valueKind), Kind)
-                Else
-                    kinds(column) = Kind.Text
-                End If
-            Next
-            If kinds(column) = Kind.None Then kinds(column) = KindOf(declared(column))
+            Dim index As Integer = column
+            Dim first As Object() = rows.FirstOrDefault(Function(row As Object()) row(index) IsNot DBNull.Value AndAlso row(index) IsNot Nothing)
+            kinds(column) = KindOf(If(first Is Nothing, declared(column), first(column).GetType()))
         Next
 
         w.Write(CByte(&H81))
@@ -442,8 +359,6 @@ Public Class Session
                     w.Write(New Byte() {&H26, 8})
                 Case Kind.Float
                     w.Write(New Byte() {&H6D, 8})
-                Case Kind.Bit
-                    w.Write(New Byte() {&H68, 1})
                 Case Kind.Time
                     w.Write(New Byte() {&H6F, 8})
                 Case Kind.Binary
@@ -493,9 +408,6 @@ Public Class Session
                     Case Kind.Float
                         w.Write(CByte(8))
                         w.Write(Convert.ToDouble(value))
-                    Case Kind.Bit
-                        w.Write(CByte(1))
-                        w.Write(CByte(If(Convert.ToBoolean(value), 1, 0)))
                     Case Kind.Time
                         Dim time As DateTime = CDate(value)
                         Dim days As Integer = (time.Date - New DateTime(1900, 1, 1)).Days
@@ -512,8 +424,6 @@ Public Class Session
     End Sub
 
     Private Function AsText(ByVal value As Object) As String
-        If TypeOf value Is DateTime Then Return SqliteDate(CDate(value))
-        If TypeOf value Is Byte() Then Return BitConverter.ToString(CType(value, Byte())).Replace("-", "")
         Return Convert.ToString(value, CultureInfo.InvariantCulture)
     End Function
 

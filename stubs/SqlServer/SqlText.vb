@@ -4,17 +4,16 @@
 Module SqlText
 
     Public Function Rewrite(ByVal sql As String) As String
-        sql = Regex.Replace(sql, "\bsystem\.dbo\.|\[dbo\]\.|\bdbo\.", "", RegexOptions.IgnoreCase)
+        sql = Regex.Replace(sql, "\bsystem\.dbo\.|\[dbo\]\.", "", RegexOptions.IgnoreCase)
         sql = Regex.Replace(sql, "\bISNULL\s*\(", "IFNULL(", RegexOptions.IgnoreCase)
         sql = Regex.Replace(sql, "\bINT\s+IDENTITY\s+PRIMARY\s+KEY\b", "INTEGER PRIMARY KEY", RegexOptions.IgnoreCase)
         sql = ConvertToCast(sql)
         sql = Regex.Replace(sql, "^\s*ALTER\s+VIEW\s+\[?(\w+)\]?\s+AS\b", "DROP VIEW IF EXISTS $1; CREATE VIEW $1 AS", RegexOptions.IgnoreCase)
 
         ' INSERT INTO t (cols) OUTPUT INSERTED.col VALUES (...)  ->  INSERT INTO t (cols) VALUES (...) RETURNING col
-        Dim output As Match = Regex.Match(sql, "\s+OUTPUT\s+(INSERTED\.\w+(\s*,\s*INSERTED\.\w+)*)", RegexOptions.IgnoreCase)
+        Dim output As Match = Regex.Match(sql, "\s+OUTPUT\s+INSERTED\.(\w+)", RegexOptions.IgnoreCase)
         If output.Success Then
-            Dim columns As String = Regex.Replace(output.Groups(1).Value, "INSERTED\.", "", RegexOptions.IgnoreCase)
-            sql = sql.Remove(output.Index, output.Length).TrimEnd().TrimEnd(";"c) & " RETURNING " & columns
+            sql = sql.Remove(output.Index, output.Length) & " RETURNING " & output.Groups(1).Value
         End If
 
         ' '(' + X + ')' : a + next to a string literal joins strings
@@ -24,7 +23,7 @@ Module SqlText
         Return sql
     End Function
 
-    ' CONVERT(type, expr) -> CAST(expr AS type), also when expr holds parentheses or another CONVERT.
+    ' CONVERT(type, expr) -> CAST(expr AS type), also when type or expr holds parentheses.
     Private Function ConvertToCast(ByVal sql As String) As String
         Dim pattern As New Regex("\bCONVERT\s*\(", RegexOptions.IgnoreCase)
         Dim found As Match = pattern.Match(sql)
@@ -35,10 +34,7 @@ Module SqlText
             Dim index As Integer = start
             Do While index < sql.Length
                 Dim c As Char = sql(index)
-                If c = "'"c Then
-                    index = sql.IndexOf("'"c, index + 1)
-                    If index < 0 Then index = sql.Length
-                ElseIf c = "("c Then
+                If c = "("c Then
                     depth += 1
                 ElseIf c = ")"c Then
                     If depth = 0 Then Exit Do
@@ -48,14 +44,10 @@ Module SqlText
                 End If
                 index += 1
             Loop
-            If comma < 0 OrElse index >= sql.Length Then
-                found = pattern.Match(sql, found.Index + 1)
-            Else
-                Dim type As String = sql.Substring(start, comma - start).Trim()
-                Dim expression As String = sql.Substring(comma + 1, index - comma - 1).Trim()
-                sql = sql.Substring(0, found.Index) & "CAST(" & expression & " AS " & type & ")" & sql.Substring(index + 1)
-                found = pattern.Match(sql, found.Index)
-            End If
+            Dim type As String = sql.Substring(start, comma - start).Trim()
+            Dim expression As String = sql.Substring(comma + 1, index - comma - 1).Trim()
+            sql = sql.Substring(0, found.Index) & "CAST(" & expression & " AS " & type & ")" & sql.Substring(index + 1)
+            found = pattern.Match(sql, found.Index)
         Loop
         Return sql
     End Function
@@ -66,31 +58,19 @@ Module SqlText
         Return before.EndsWith("'") OrElse after.StartsWith("'")
     End Function
 
-    ' The statements of a batch, split at the semicolons outside quotes, brackets and comments.
+    ' The statements of a batch, split at the semicolons outside quotes.
     Public Function Split(ByVal sql As String) As List(Of String)
         Dim statements As New List(Of String)
         Dim start As Integer = 0
         Dim index As Integer = 0
         Do While index < sql.Length
             Dim c As Char = sql(index)
-            Dim closing As Integer = -2
-            If c = "'"c OrElse c = """"c OrElse c = "`"c Then
-                closing = sql.IndexOf(c, index + 1)
-            ElseIf c = "["c Then
-                closing = sql.IndexOf("]"c, index + 1)
-            ElseIf c = "-"c AndAlso index + 1 < sql.Length AndAlso sql(index + 1) = "-"c Then
-                closing = sql.IndexOf(vbLf, index)
-            ElseIf c = "/"c AndAlso index + 1 < sql.Length AndAlso sql(index + 1) = "*"c Then
-                closing = sql.IndexOf("*/", index + 2)
-                If closing >= 0 Then closing += 1
+            If c = "'"c Then
+                index = sql.IndexOf(c, index + 1)
+                If index < 0 Then index = sql.Length
             ElseIf c = ";"c Then
                 statements.Add(sql.Substring(start, index - start))
                 start = index + 1
-            End If
-            If closing = -1 Then
-                index = sql.Length
-            ElseIf closing >= 0 Then
-                index = closing
             End If
             index += 1
         Loop
