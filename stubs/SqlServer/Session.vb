@@ -386,7 +386,7 @@ Public Class Session
                     w.Write(ULong.MaxValue)
                     Return
                 End If
-                Dim data As Byte() = If(valueKind = Kind.Binary, CType(value, Byte()), Encoding.Unicode.GetBytes(AsText(value)))
+                Dim data As Byte() = If(valueKind = Kind.Binary, CType(value, Byte()), Encoding.Unicode.GetBytes(Convert.ToString(value, CultureInfo.InvariantCulture)))
                 w.Write(CULng(data.Length))
                 If data.Length > 0 Then
                     w.Write(data.Length)
@@ -422,10 +422,6 @@ Public Class Session
                 End Select
         End Select
     End Sub
-
-    Private Function AsText(ByVal value As Object) As String
-        Return Convert.ToString(value, CultureInfo.InvariantCulture)
-    End Function
 
     Private Sub WriteBVarChar(ByVal text As String)
         w.Write(CByte(text.Length))
