@@ -55,9 +55,17 @@ Public Class Dn29
     Private Sub ShowMO()
 
         lblMessage.Text = ""
-        Dim sql As Object = "SELECT * FROM VIEW_MO WHERE SERIALNAME ='" & txtMO.Text & "'"
+        Dim sql As Object = "SELECT * FROM VIEW_MO WHERE SERIALNAME = @serial"
 
-        Dim dt As DataTable = GetDatatable(sql)
+        Dim dt As DataTable = GetDatatable(sql, New SqlParameter("@serial", txtMO.Text))
+        ' An order that is not found clears the screen's order as an inactive one does.
+        If dt.Rows.Count = 0 Then
+            lblHod.Text = ""
+            inDgima = False
+            curSerialName = ""
+            curDocno = ""
+            Return
+        End If
         If dt.Rows.Count > 0 And _
         dt.Rows(0).Item("ROTL_ISACTIVE") <> "Y" Then
             lblHod.Text = " פקע לא פעילה !!! מוצר" & vbNewLine _
@@ -119,8 +127,8 @@ Public Class Dn29
         If e.KeyCode = Keys.Enter Then
             Dim sql As String
 
-            sql = "SELECT S.SERIALNAME FROM CUSTPARTA CPA,CUSTPART CP,SERIAL S WHERE CPA.CUSTPART = CP.CUSTPART AND CP.PART = S.PART AND S.ROTL_ISACTIVE = 'Y' AND CPA.CUSTPARTBARCODE ='" & textCustomerBarcode.Text & "'"
-            Dim dt As DataTable = GetDatatable(sql)
+            sql = "SELECT S.SERIALNAME FROM CUSTPARTA CPA,CUSTPART CP,SERIAL S WHERE CPA.CUSTPART = CP.CUSTPART AND CP.PART = S.PART AND S.ROTL_ISACTIVE = 'Y' AND CPA.CUSTPARTBARCODE = @barcode"
+            Dim dt As DataTable = GetDatatable(sql, New SqlParameter("@barcode", textCustomerBarcode.Text))
 
             If dt.Rows.Count <> 1 Then
                 Me.lblHod.Text = "אין פקע פעילה לברקוד נבחר"

@@ -56,12 +56,21 @@ Public Class SamplingTests
     End Sub
 
     <Test>
+    Public Sub TypedSerialThatIsNotFoundClearsTheOrder()
+        PickMachine("SR1001")
+        screen.txtMO.Text = "SR'1001"
+        Press(screen.txtMO, Keys.Enter)
+        Assert.AreEqual("", screen.curSerialName)
+        Assert.AreEqual("", screen.lblHod.Text)
+    End Sub
+
+    <Test>
     Public Sub CustomerBarcodeFindsItsActiveSerial()
         screen.textCustomerBarcode.Text = "7290000000017"
         Press(screen.textCustomerBarcode, Keys.Enter)
         Assert.AreEqual("SR1001", screen.txtMO.Text)
         Assert.AreEqual("SR1001", screen.curSerialName)
-        screen.textCustomerBarcode.Text = "0000"
+        screen.textCustomerBarcode.Text = "7290000000017'"
         Press(screen.textCustomerBarcode, Keys.Enter)
         Assert.AreEqual("", screen.txtMO.Text)
         Assert.AreEqual("", screen.lblHod.Text)
