@@ -258,7 +258,8 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
                         ' Ubah byte array menjadi Image
                         Dim imageBytes As Byte() = DirectCast(row("foto"), Byte())
                         Using ms As MemoryStream = New MemoryStream(imageBytes)
-                            img = Image.FromStream(ms)
+                            ' A copy, as an image read from a stream needs the stream for as long as it lives.
+                            img = New Bitmap(Image.FromStream(ms))
                         End Using
                     Catch ex As Exception
                         img = Nothing
@@ -273,7 +274,7 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
                                    row("role").ToString(),
                                    row("jabatan").ToString(),
                                    row("status").ToString(),
-                                   row("password").ToString(),
+                                   "••••••",
                                    img) ' Menambahkan gambar ke kolom
             Next
         Catch ex As Exception

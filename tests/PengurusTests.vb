@@ -39,6 +39,7 @@ Public Class PengurusTests
     <Test>
     Public Sub OpensWithTheMembersPhotosChoicesAndNextId()
         Assert.AreEqual("admin", screen.DataGridView1.Rows(0).Cells("username").Value)
+        Assert.AreNotEqual(Scalar("SELECT password FROM tbpengurus WHERE username = 'admin'"), screen.DataGridView1.Rows(0).Cells("password").Value)
         Assert.IsInstanceOf(Of Image)(screen.DataGridView1.Rows(0).Cells("foto").Value)
         CollectionAssert.AreEqual({"Sekretaris", "Bendahara", "Donatur"}, screen.cmbjabatan.Items)
         Assert.IsFalse(screen.cmbjabatan.Enabled)
