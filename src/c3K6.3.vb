@@ -201,13 +201,13 @@ Partial Public Class c3K6
             shell.CommandLine("\\192.168.1.1\renvador\btw540\MoReportLabels\" & bartendPath & " /PRN=""""/d=c:\RIT\btw.txt /p /c=" & copiesLabel)
             Dim btwcount As Integer = 0
 
-            ' Polls every 500 ms. On the 10th poll, about 5 seconds in, the first process named
-            ' bartend is killed once. The loop then keeps waiting until none remain, so the pallet
-            ' log opens only after printing ends.
+            ' Polls every 500 ms. From the 10th poll on, about 5 seconds in, the first process named
+            ' bartend is killed at each poll, until none remain, so the pallet log opens only after
+            ' printing ends.
             While Process.GetProcessesByName("bartend").Count > 0
                 Threading.Thread.Sleep(500)
                 btwcount = btwcount + 1
-                If btwcount = 10 Then
+                If btwcount >= 10 Then
                     Process.GetProcessesByName("bartend")(0).Kill()
                 End If
             End While

@@ -201,7 +201,13 @@ Public Class ReportingTests
     <Test>
     Public Sub ReportButtonPrintsTheCartonPalletLabel()
         Scan("1.SR1001.1500")
+        Dim bartend = Path.Combine(Path.GetTempPath(), "bartend")
+        File.Copy("/bin/sleep", bartend, True)
+        Dim labelEngines = {Process.Start(bartend, "30"), Process.Start(bartend, "30")}
+        Dim started = Now
         screen.btnReportAndPrint.PerformClick()
+        Assert.Less((Now - started).TotalSeconds, 10)
+        Assert.IsTrue(labelEngines.All(Function(engine) engine.HasExited))
         Dim printed = PrintedLabel()
         Assert.AreEqual("\\192.168.1.1\renvador\btw540\MoReportLabels\PALLETEHEB_PAL.btw /PRN=""""/d=c:\RIT\btw.txt /p /c=2", printed(0))
         Dim header = File.ReadAllLines("c:\RIT\btw.txt").Reverse().Skip(1).First().Split(","c).ToList()
