@@ -20,7 +20,7 @@ Partial Public Class c3K6
         boxBarcode.allBarcode = txtBarcodeInput.Text
         ' The search for the dot starts at index 2, so a dot in the first two characters does not
         ' count. A barcode with no later dot is rejected.
-        boxBarcode.dotLocation = boxBarcode.allBarcode.IndexOf(".", 2)
+        boxBarcode.dotLocation = boxBarcode.allBarcode.IndexOf(".", Math.Min(2, boxBarcode.allBarcode.Length))
 
         If boxBarcode.dotLocation = -1 Then
             MsgBox("תקלה במבנה ברקוד שהוקלד")
