@@ -74,11 +74,10 @@ Public Class FloorLayout
                                 ' Math.Round rounds halves to even, so 1 of 8 reported (12.5)
                                 ' shows 12 and 3 of 8 (37.5) shows 38; 45 of 60 gives 75.
                                 percent = Math.Round(row("REPORTED") / row("REQUIRED") * 100)
-                                ' ProgressBar.Value must stay within 0 to 100, so anything above
-                                ' is clamped.
-                                If percent > 100 Then percent = 100
                             End If
-                            progressBar.Value = percent
+                            ' ProgressBar.Value must stay within 0 to 100, so the bar and the slot
+                            ' take at most 100; the colour uses the raw figure, so 130 turns DarkBlue.
+                            progressBar.Value = Math.Min(percent, 100)
                             progressBar.ForeColor = If(percent > 100, Color.DarkBlue, Color.LightSkyBlue)
 
 
@@ -88,7 +87,7 @@ Public Class FloorLayout
                             MACS(macid).name = row("MAC_FOR_SCREEN")
                             MACS(macid).location = ctrl.Location
                             MACS(macid).tab = page.Name
-                            MACS(macid).serialpercent = percent
+                            MACS(macid).serialpercent = progressBar.Value
                             MACS(macid).serialPercentBackground = progressBar.ForeColor
 
                         End If
