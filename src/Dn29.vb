@@ -133,6 +133,7 @@ Public Class Dn29
             If dt.Rows.Count <> 1 Then
                 Me.lblHod.Text = "אין פקע פעילה לברקוד נבחר"
                 Me.lblHod.ForeColor = Color.Red
+                Application.DoEvents()
                 Thread.Sleep(2000)
                 Me.lblHod.Text = ""
                 textCustomerBarcode.Text = "ברקוד מקט לקוח"
@@ -233,6 +234,7 @@ Public Class Dn29
         If Not inDgima Then
             lblMessage.Text = "לא ניתן לצאת מדגימה לפני כניסה"
             lblMessage.Visible = True
+            Return
         End If
         If MsgBox("האם אתה בטוח שברצונך לסיים את טופס הדגימה?", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
             Dim sql As String
