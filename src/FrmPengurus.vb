@@ -665,7 +665,8 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
                 cmbrole.Text = dr("role").ToString()       ' Menampilkan role
                 txtnohp.Text = dr("nohp").ToString()       ' Menampilkan nomor HP
                 txtemail.Text = dr("email").ToString()     ' Menampilkan email
-                txtfoto.Text = dr("foto").ToString()       ' Menampilkan foto
+                txtfoto.Text = ""                          ' Foto disimpan sebagai gambar, bukan path
+                PictureBox2.Image = If(IsDBNull(dr("foto")), Nothing, Image.FromStream(New MemoryStream(DirectCast(dr("foto"), Byte()))))       ' Menampilkan foto
             Else
                 MessageBox.Show("Data tidak ditemukan!", "Informasi", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
