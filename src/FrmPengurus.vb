@@ -164,9 +164,9 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
         txtfoto.Text = ""               ' Mengosongkan textbox Foto (mengosongkan path gambar)
 
         ' Mengosongkan ComboBox
-        cmbjabatan.Items.Clear()        ' Mengosongkan item dalam combobox jabatan
-        cmbrole.Items.Clear()           ' Mengosongkan item dalam combobox role
-        cmbstatus.Items.Clear()         ' Mengosongkan item dalam combobox status
+        cmbjabatan.SelectedIndex = -1   ' Mengosongkan pilihan combobox jabatan
+        cmbrole.SelectedIndex = -1      ' Mengosongkan pilihan combobox role
+        cmbstatus.SelectedIndex = -1    ' Mengosongkan pilihan combobox status
     End Sub
 
     Private Sub GenerateNextID()

@@ -99,6 +99,7 @@ Public Class PengurusTests
         CollectionAssert.AreEqual({"Data berhasil diperbarui!"}, Click(screen.btedit))
         Assert.AreEqual("Jl. Melati 9", Scalar("SELECT alamat FROM tbpengurus WHERE username = 'budi'"))
         Assert.AreEqual("", screen.txtnama.Text)
+        Assert.AreEqual({3, 2, 2}, {screen.cmbjabatan.Items.Count, screen.cmbrole.Items.Count, screen.cmbstatus.Items.Count})
 
         CollectionAssert.AreEqual({"Username harus diisi!"}, Click(screen.btdelete))
         screen.txtnama.Text = "budi"
