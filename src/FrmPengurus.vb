@@ -674,7 +674,7 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
         Catch ex As Exception
             MessageBox.Show("Error saat mencari data: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            dr.Close()
+            If dr IsNot Nothing Then dr.Close()
             conn.Close()
         End Try
     End Sub

@@ -143,6 +143,20 @@ Public Class PengurusTests
     End Sub
 
     <Test>
+    Public Sub FindWithTheDatabaseDownShowsTheErrors()
+        Dim settings = Global.Jn63Krt.My.MySettings.Default
+        Dim connectionString = settings.ConnectionString
+        settings("ConnectionString") = "Data Source=127.0.0.1,1;User ID=x;Password=x;Connect Timeout=1"
+        Try
+            Dim texts = Click(screen.btcari, "budi")
+            Assert.AreEqual(3, texts.Count)
+            StringAssert.StartsWith("Error saat mencari data: ", texts(2))
+        Finally
+            settings("ConnectionString") = connectionString
+        End Try
+    End Sub
+
+    <Test>
     Public Sub LogOutClosesAfterConfirming()
         Click(screen.btn_keluar, DialogResult.No)
         Assert.IsFalse(screen.IsDisposed)
