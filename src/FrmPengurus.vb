@@ -13,6 +13,7 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
     Dim record As New BindingSource
     Dim newID As Integer
     Dim bmp As Bitmap
+    Dim nextPrintRow As Integer
     Dim garis As New Label
     Private ReadOnly _logger As Object
     Private ReadOnly Guard As Object
@@ -500,6 +501,7 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
 
         ' Revert the height back to its original value
         DataGridView1.Height = temp
+        nextPrintRow = 0
         PrintDocument1.Print()
     End Sub
 
@@ -559,7 +561,14 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
 
         ' Isi data
         For Each row As DataGridViewRow In DataGridView1.Rows
-            If row.IsNewRow Then Continue For
+            If row.IsNewRow OrElse row.Index < nextPrintRow Then Continue For
+
+            ' Baris yang tidak muat di atas footer dicetak di halaman berikutnya
+            If startY + rowHeight > footerY Then
+                nextPrintRow = row.Index
+                e.HasMorePages = True
+                Return
+            End If
 
             x = startX
 

@@ -140,6 +140,13 @@ Public Class PengurusTests
         screen.btprint.PerformClick()
         Assert.AreEqual(1, pages)
         Assert.IsTrue(WaitFor(Function() printed() > before, 30))
+
+        For i = 1 To 20
+            screen.DataGridView1.Rows.Add("user" & i, "", "", "", "", "", "", "")
+        Next
+        screen.PrintDocument1.PrintController = New Printing.PreviewPrintController()
+        screen.btprint.PerformClick()
+        Assert.AreEqual(3, pages)
     End Sub
 
     <Test>
