@@ -149,8 +149,8 @@ Public Class FloorLayout
         ' The scan code wraps the serial name, so "A7" becomes "1.A7.1".
         Dim scanCode As String = "1." + FZ_CODE + ".1"
         barcode = scanCode
-        c3K6.Show()
-        c3K6.txtForEZbarcode(barcode)
+        ROTLabelPrintManager.Show()
+        ROTLabelPrintManager.txtForEZbarcode(barcode)
 
     End Sub
 

@@ -56,7 +56,7 @@ Public Class FloorTests
         Refresh()
         Run(screen.TabPage1.Controls("SHRED_101"), "OnClick", EventArgs.Empty)
         Assert.AreEqual("1.G24001.1", screen.barcode)
-        Dim reporting = Jn63Krt.My.MyProject.Forms.c3K6
+        Dim reporting = Jn63Krt.My.MyProject.Forms.ROTLabelPrintManager
         Assert.AreEqual("G24001", reporting.lblMoNumberValue.Text)
         Assert.AreEqual("1.G24001.1", reporting.txtBarcodeInput.Text)
         Assert.AreEqual(TYPEBARCODE.SHRED, reporting.typeOfBarcode)

@@ -2,11 +2,11 @@ Imports Jn63Krt
 
 Public Class ReportingTests
 
-    Private screen As c3K6
+    Private screen As ROTLabelPrintManager
 
     <SetUp>
     Public Sub Open()
-        screen = New c3K6()
+        screen = New ROTLabelPrintManager()
         screen.Show()
     End Sub
 

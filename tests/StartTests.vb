@@ -10,7 +10,7 @@ Public Class StartTests
                 SetValue(application, New ReadOnlyCollection(Of String)(If(screen = "", {}, {screen})))
             Run(application, "OnCreateMainForm")
             Dim form As Form = GetType(ApplicationServices.WindowsFormsApplicationBase).GetProperty("MainForm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(application)
-            Assert.AreEqual(If(screen = "", "c3K6", screen), form.GetType().Name)
+            Assert.AreEqual(If(screen = "", "ROTLabelPrintManager", screen), form.GetType().Name)
             form.Show()
             Assert.IsTrue(WaitFor(Function() form.Visible))
             form.Close()

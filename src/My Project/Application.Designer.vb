@@ -16,7 +16,7 @@ Namespace My
                 Case "FrmPengurus"
                     Me.MainForm = Global.Jn63Krt.FrmPengurus
                 Case Else
-                    Me.MainForm = Global.Jn63Krt.c3K6
+                    Me.MainForm = Global.Jn63Krt.ROTLabelPrintManager
             End Select
         End Sub
 

@@ -1,6 +1,6 @@
 Imports Jn63Krt
 Namespace Global.Jn63Krt
-Partial Public Class c3K6
+Partial Public Class ROTLabelPrintManager
 
     Private Sub numericRollLength_KeyPress(sender As Object, e As System.Windows.Forms.KeyEventArgs)
 

@@ -2,9 +2,7 @@ Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 Imports System.Drawing.Printing
 Imports System.Runtime.CompilerServices
 
-#Region "3"
-
-Partial Public Class c3K6
+Partial Public Class ROTLabelPrintManager
     Dim flag As Boolean
     Private firstBox As String = "0"
     Private lastBox As String = "0"
@@ -122,4 +120,3 @@ Partial Public Class c3K6
     End Sub
 
 End Class
-#End Region

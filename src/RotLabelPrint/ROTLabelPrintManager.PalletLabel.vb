@@ -1,6 +1,6 @@
 Imports System.IO
 
-Partial Public Class c3K6
+Partial Public Class ROTLabelPrintManager
 
     Private Sub timerCurrentTime_Tick(sender As Object, e As EventArgs)
         Dim currentTime As Date = Now()

@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 Imports System.Timers
 
-Partial Public Class c3K6
+Partial Public Class ROTLabelPrintManager
 
     ''' <summary>
     ''' Validates a scanned carton, roll or partial-pallet barcode against its work order and

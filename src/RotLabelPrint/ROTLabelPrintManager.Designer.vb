@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-Partial Class c3K6
+Partial Class ROTLabelPrintManager
     Inherits System.Windows.Forms.Form
 
     <System.Diagnostics.DebuggerNonUserCode()>
@@ -219,7 +219,7 @@ Partial Class c3K6
         Me.Controls.Add(Me.lblYITROT)
         Me.Controls.Add(Me.lblCancelYitrot)
         Me.Controls.Add(Me.lblApproveYitrot)
-        Me.Name = "c3K6"
+        Me.Name = "ROTLabelPrintManager"
         Me.Text = "דיווח ייצור"
         Me.ResumeLayout(False)
         Me.PerformLayout()
