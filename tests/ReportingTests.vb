@@ -48,7 +48,7 @@ Public Class ReportingTests
         logGrid.Columns.Remove("LOGDATE")
 
         SetField(screen, "isManager", True)
-        screen.a5A0(True)
+        screen.resetScreen(True)
         Assert.IsTrue(Field(screen, "isManager"))
         screen.lblStatus.Text = ""
         Press(screen.txtPlus, Keys.Escape)

@@ -8,7 +8,7 @@ Partial Public Class ROTLabelPrintManager
     ''' prepares the screen for reporting. Every rejection returns early, so the steps after a
     ''' failed check never run.
     ''' </summary>
-    Sub Tc56()
+    Sub checkBarcode()
         enableControls(True)
         ' Only barcodes whose first character is 1, 5 or 2 are accepted.
         If Not (Mid(txtBarcodeInput.Text, 1, 1) = "1" Or Mid(txtBarcodeInput.Text, 1, 1) = "5" Or Mid(txtBarcodeInput.Text, 1, 1) = "2") Then

@@ -68,7 +68,7 @@ Partial Public Class ROTLabelPrintManager
         ' When label data is missing, nothing is written or printed.
         If Not setPalleteData() Then
             MsgBox("לא ניתן להשיג נתוני תווית משטח")
-            a5A0(False)
+            resetScreen(False)
         Else
             palleteData.totalBoxes = lblAlredyBoxQnty.Text
             palleteData.palleteQnty = boxBarcode.qntyInNotFinishedPallet
@@ -220,7 +220,7 @@ Partial Public Class ROTLabelPrintManager
     Private Sub textBox_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
         Select Case e.KeyCode
             Case Keys.Escape
-                a5A0(False)
+                resetScreen(False)
             Case Keys.Enter
                 NextControl_KeyDown(e, e)
         End Select

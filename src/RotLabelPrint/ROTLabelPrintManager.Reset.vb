@@ -30,26 +30,21 @@ Partial Public Class ROTLabelPrintManager
     ''' Resets the reporting screen for the next goods entry. Passing True keeps the current
     ''' manager state and leaves the clock timer and its colour unchanged.
     ''' </summary>
-    Public Sub a5A0(Optional ByVal w1T5 As Boolean = False)
-        Dim blocknow As New Object
+    Public Sub resetScreen(Optional ByVal keepManagerState As Boolean = False)
 
         lblStatus.Text = "Goods"
         txtBarcodeInput.Enabled = True
         txtBarcodeInput.Text = ""
-        Dim STR33_NOTES As String = "0"
-        Dim STR44_NOTES As String = "0"
 
 
         NumUpDownNumberOfBoxes.Value = 1
 
-        blocknow = Nothing
 
-        If Not w1T5 Then
+        If Not keepManagerState Then
 
             isManager = False
             timerCurrentTime.Enabled = True
             lblCurrentTime.ForeColor = Color.Black
-            blocknow = Nothing
 
         End If
 
@@ -83,7 +78,6 @@ Partial Public Class ROTLabelPrintManager
         ' Only pallet barcodes hide the copy button and clear the pallet surplus.
         If typeOfBarcode = TYPEBARCODE.PAL Then
             btnPrintCopy.Visible = False
-            blocknow = Nothing
             txtPlusPAL.Text = 0
         End If
         plusBox = False
@@ -102,7 +96,6 @@ Partial Public Class ROTLabelPrintManager
         firstBox = 0
         lblFirstBox.Text = "0"
         lastBox = 0
-        blocknow = Nothing
 
     End Sub
 

@@ -41,8 +41,8 @@ Partial Public Class ROTLabelPrintManager
     End Sub
     Private Sub txtBarcodeinput_KeyUp(sender As Object, e As KeyEventArgs)
 
-        If e.KeyCode = Keys.Escape Then a5A0(False)
-        If e.KeyCode = Keys.Enter Then Tc56()
+        If e.KeyCode = Keys.Escape Then resetScreen(False)
+        If e.KeyCode = Keys.Enter Then checkBarcode()
 
     End Sub
     Private Sub txtPlusPAL_Leave(sender As Object, e As EventArgs)
@@ -164,9 +164,9 @@ Partial Public Class ROTLabelPrintManager
     End Function
     Sub txtForEZbarcode(ByVal txt As String)
 
-        a5A0(False)
+        resetScreen(False)
         txtBarcodeInput.Text = txt
-        Tc56()
+        checkBarcode()
 
     End Sub
 End Class
