@@ -2,11 +2,11 @@ Imports Jn63Krt
 
 Public Class SamplingTests
 
-    Private screen As Dn29
+    Private screen As WeightSampling
 
     <SetUp>
     Public Sub Open()
-        screen = New Dn29()
+        screen = New WeightSampling()
         screen.Show()
     End Sub
 
@@ -143,7 +143,7 @@ Public Class SamplingTests
 
     <Test>
     Public Sub LyricsAreSplitIntoBlocksForTheSlide()
-        Dim importer As New Dn29.LyricsImporter()
+        Dim importer As New WeightSampling.LyricsImporter()
         Dim song = Path.GetTempFileName()
         File.WriteAllText(song, "Line one" & vbLf & "Line two" & vbLf & vbLf & "  " & vbLf & vbLf & "Chorus" & vbLf)
         Assert.AreEqual("Line one" & vbLf & "Line two" & vbLf & vbLf & "Chorus", importer.ReadLyricsFile(song))

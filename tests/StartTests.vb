@@ -4,7 +4,7 @@ Public Class StartTests
 
     <Test>
     Public Sub EachScreenOpensFromTheStartAndCloses()
-        For Each screen In {"", "FloorLayout", "Dn29", "ClientesManagementView", "FrmPengurus"}
+        For Each screen In {"", "FloorLayout", "WeightSampling", "ClientesManagementView", "FrmPengurus"}
             Dim application As New Jn63Krt.My.MyApplication()
             GetType(ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", BindingFlags.NonPublic Or BindingFlags.Instance).
                 SetValue(application, New ReadOnlyCollection(Of String)(If(screen = "", {}, {screen})))

@@ -9,8 +9,8 @@ Namespace My
             Select Case If(CommandLineArgs.Count = 0, "", CommandLineArgs(0))
                 Case "FloorLayout"
                     Me.MainForm = Global.Jn63Krt.FloorLayout
-                Case "Dn29"
-                    Me.MainForm = Global.Jn63Krt.Dn29
+                Case "WeightSampling"
+                    Me.MainForm = Global.Jn63Krt.WeightSampling
                 Case "ClientesManagementView"
                     Me.MainForm = Global.Jn63Krt.ClientesManagementView
                 Case "FrmPengurus"

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-Partial Class Dn29
+Partial Class WeightSampling
     Inherits System.Windows.Forms.Form
 
     <System.Diagnostics.DebuggerNonUserCode()>
@@ -140,11 +140,11 @@ Partial Class Dn29
         Me.Controls.Add(Me.lblMessage)
         Me.Controls.Add(Me.lblprobok)
         Me.Controls.Add(Me.lblprobup)
-        Me.Name = "Dn29"
+        Me.Name = "WeightSampling"
         Me.Text = "דגימת משקלים"
         Me.ResumeLayout(False)
         Me.PerformLayout()
-        AddHandler Me.Load, AddressOf Dn29_Load
+        AddHandler Me.Load, AddressOf WeightSampling_Load
         AddHandler Me.ComboMachines.SelectedIndexChanged, AddressOf ComboMachines_SelectedIndexChanged
         AddHandler Me.textCustomerBarcode.KeyDown, AddressOf txtMO_KeyDown
         AddHandler Me.txtMO.KeyUp, AddressOf txtMO_KeyUp

@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports System.IO
 Imports System.IO.Ports
 Imports System.Threading
-Public Class Dn29
+Public Class WeightSampling
     Public inReadMode As Boolean
     Public MIN_WEIGHT As Decimal
     Public MAX_WEIGHT As Decimal
@@ -30,7 +30,7 @@ Public Class Dn29
 
     End Sub
     Public SamplesCount As Integer
-    Private Sub Dn29_Load(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub WeightSampling_Load(ByVal sender As Object, ByVal e As EventArgs)
         initControls()
         textCustomerBarcode.Text = "ברקוד מקט לקוח"
         textCustomerBarcode.SelectAll()
