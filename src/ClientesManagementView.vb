@@ -78,7 +78,7 @@ Public Class ClientesManagementView
         End If
 
         ' When several cells are selected, only the row of the first one is used.
-        Dim filaSeleccionada As Object = DataGridView1.SelectedCells(0).OwningRow
+        Dim filaSeleccionada As DataGridViewRow = DataGridView1.SelectedCells(0).OwningRow
         Dim idCliente As Integer = Convert.ToInt32(filaSeleccionada.Cells("Id").Value)
         ' EditedFormattedValue picks up text still being typed in a cell, which has not yet been
         ' committed to Value.
@@ -120,7 +120,7 @@ Public Class ClientesManagementView
             Return
         End If
 
-        Dim filaSeleccionada As Object = DataGridView1.SelectedCells(0).OwningRow
+        Dim filaSeleccionada As DataGridViewRow = DataGridView1.SelectedCells(0).OwningRow
         Dim idCliente As Integer = Integer.Parse(filaSeleccionada.Cells("Id").Value.ToString())
         Dim nombreCliente As String = filaSeleccionada.Cells("Cliente").Value.ToString()
 

@@ -171,33 +171,33 @@ Public Class FloorLayout
 
             For Each lbl As Control In sender.Controls
                ' Mid is 1-based, so this checks the first three characters of the name.
-               If TypeOf lbl Is Label AndAlso Mid(CType(lbl, Label).Name, 1, 3) = "MAC" Then
+               If TypeOf lbl Is Label AndAlso Mid(lbl.Name, 1, 3) = "MAC" Then
                     Dim underscorePos As Integer = lbl.Name.IndexOf("_"c)
                     Dim macId As String = If(underscorePos < 0, String.Empty, lbl.Name.Substring(underscorePos + 1))
                     Dim rows = dt.Select("WORKCNAME = '" & macId & "'")
                     If rows.Length = 0 Then
                         'אין פקע פעילה על המקום
-                        CType(lbl, Label).Text = "אין פקע פעילה"
-                        CType(lbl, Label).BackColor = InActiveColor
+                        lbl.Text = "אין פקע פעילה"
+                        lbl.BackColor = InActiveColor
                     Else
                         'יש פקע פעילה
                         Dim row = rows(0)
                         Debug.Print(row("MAC_FOR_SCREEN") & "|" & row("PARTNUMBER"))
                         If row("PARTNUMBER") = "000" Then
 
-                            CType(lbl, Label).Text = row("MAC_FOR_SCREEN")
-                            CType(lbl, Label).BackColor = InActiveColor
+                            lbl.Text = row("MAC_FOR_SCREEN")
+                            lbl.BackColor = InActiveColor
 
                         Else
 
                             ' GRND work centres show the full part number and get no slot or
                             ' progress bar.
                             If row("WORKCNAME").ToString().StartsWith("GRND") Then
-                                CType(lbl, Label).Text = row("MAC_FOR_SCREEN") & vbCrLf & row("PARTNUMBER").ToString()
-                                CType(lbl, Label).BackColor = ActiveColor
+                                lbl.Text = row("MAC_FOR_SCREEN") & vbCrLf & row("PARTNUMBER").ToString()
+                                lbl.BackColor = ActiveColor
                             Else
-                                CType(lbl, Label).Text = row("MAC_FOR_SCREEN") & vbCrLf & row("PARTNUMBER").ToString().Substring(0, 3)
-                                CType(lbl, Label).BackColor = ActiveColor
+                                lbl.Text = row("MAC_FOR_SCREEN") & vbCrLf & row("PARTNUMBER").ToString().Substring(0, 3)
+                                lbl.BackColor = ActiveColor
                                 ' The id after the underscore must be numeric and within 0 to 1000
                                 ' to fit the 1001 slots of MACS.
                                 index = CType(macId, Integer)
@@ -206,7 +206,7 @@ Public Class FloorLayout
                                 Me.MACS(index) = New MachineSlot() With {
                                     .id = macId,
                                     .name = row("MAC_FOR_SCREEN"),
-                                    .location = CType(lbl, Label).Location,
+                                    .location = lbl.Location,
                                     .tab = sender.Name}
                                 Dim lblSerialPercent As ProgressBar = TryCast(sender.Controls("BAR_" & MACS(index).id), ProgressBar)
                                 If lblSerialPercent IsNot Nothing Then

@@ -494,7 +494,7 @@ Public Class FrmPengurus : Inherits System.Windows.Forms.Form
         DataGridView1.Height = DataGridView1.RowCount * DataGridView1.RowTemplate.Height
 
         ' Create a new bitmap with the full size of the DataGridView
-        bmp = New Bitmap(CInt(DataGridView1.Width), CInt(DataGridView1.Height))
+        bmp = New Bitmap(DataGridView1.Width, DataGridView1.Height)
 
         ' Draw the DataGridView's content to the bitmap
         DataGridView1.DrawToBitmap(bmp, New System.Drawing.Rectangle(0, 0, DataGridView1.Width, DataGridView1.Height))

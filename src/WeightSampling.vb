@@ -55,7 +55,7 @@ Public Class WeightSampling
     Private Sub ShowMO()
 
         lblMessage.Text = ""
-        Dim sql As Object = "SELECT * FROM VIEW_MO WHERE SERIALNAME = @serial"
+        Dim sql As String = "SELECT * FROM VIEW_MO WHERE SERIALNAME = @serial"
 
         Dim dt As DataTable = GetDatatable(sql, New SqlParameter("@serial", txtMO.Text))
         ' An order that is not found clears the screen's order as an inactive one does.
@@ -211,7 +211,7 @@ Public Class WeightSampling
 
         If IsNumeric(str) Then
 
-            Return CStr(str) * 1
+            Return CDbl(str)
         Else
             Return 0
         End If
@@ -312,7 +312,7 @@ Public Class WeightSampling
             Me.GridCurSerial.DataSource = dt
         End If
 
-        For i As Object = 0 To Me.GridCurSerial.Rows.Count - 1
+        For i As Integer = 0 To Me.GridCurSerial.Rows.Count - 1
 
             If Me.GridCurSerial.Item(3, i).Value = "תקין" Then
                 Me.GridCurSerial.Rows(i).DefaultCellStyle.BackColor = Color.LightGreen
@@ -372,16 +372,16 @@ Public Class WeightSampling
 
         Public Function PasteLyrics() As Object
             Dim lyricsForm As New Form()
-            Dim textBox As Object = New TextBox() With {.Multiline = True, .Dock = DockStyle.Fill}
+            Dim textBox As New TextBox() With {.Multiline = True, .Dock = DockStyle.Fill}
             Dim text As String = textBox.Text
             Dim lyrics As String = ExtractLyrics(text)
             lyricsForm.Controls.Add(textBox)
             lyricsForm.Text = "Paste Lyrics"
             lyricsForm.Width = 600
             lyricsForm.Height = 400
-            Dim okButton As Object = New Button() With {.Text = "OK", .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}
+            Dim okButton As New Button() With {.Text = "OK", .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}
             lyricsForm.Controls.Add(okButton)
-            Dim cancelButton As Object = New Button() With {.Text = "Cancel", .DialogResult = DialogResult.Cancel, .Dock = DockStyle.Bottom}
+            Dim cancelButton As New Button() With {.Text = "Cancel", .DialogResult = DialogResult.Cancel, .Dock = DockStyle.Bottom}
             lyricsForm.Controls.Add(cancelButton)
             If lyricsForm.ShowDialog() = DialogResult.OK Then
                 text = textBox.Text
@@ -395,7 +395,7 @@ Public Class WeightSampling
             Dim lyrics As New List(Of String)
             Dim blocks As String() = text.Split(New String() {Environment.NewLine & Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
             Console.WriteLine("Extracted Lyrics:")
-            Dim slide As Object
+            Dim slide As Slide
             Dim result As String
             For Each block As String In blocks
                 Dim trimmed As String = block.Trim()
