@@ -83,7 +83,7 @@ Partial Class FloorLayout
         Me.TabPage1.ResumeLayout(False)
         Me.ResumeLayout(False)
         AddHandler Me.Shown, AddressOf FloorLayout_Shown
-        AddHandler Me.RefreshTimer.Tick, AddressOf updateScreensHreds
+        AddHandler Me.RefreshTimer.Tick, AddressOf updateScreenShreds
     End Sub
 
     Friend WithEvents HADPASA As System.Windows.Forms.TabControl

@@ -35,7 +35,7 @@ Public Class FloorLayout
 
         Next
     End Sub
-    Sub updateScreensHreds()
+    Sub updateScreenShreds()
         Dim dt As DataTable = GetDatatable("SELECT * FROM VIEW_MO_MINIMAL")
         For Each page As TabPage In HADPASA.TabPages
             For Each ctrl As Control In page.Controls

@@ -146,10 +146,10 @@ Partial Class WeightSampling
         Me.PerformLayout()
         AddHandler Me.Load, AddressOf WeightSampling_Load
         AddHandler Me.ComboMachines.SelectedIndexChanged, AddressOf ComboMachines_SelectedIndexChanged
-        AddHandler Me.textCustomerBarcode.KeyDown, AddressOf txtMO_KeyDown
+        AddHandler Me.textCustomerBarcode.KeyDown, AddressOf textCustomerBarcode_KeyDown
         AddHandler Me.txtMO.KeyUp, AddressOf txtMO_KeyUp
         AddHandler Me.BackgroundWorker1.DoWork, AddressOf PortDataReceived
-        AddHandler Me.BtnAddWeight.MouseDown, AddressOf BtnAddWeight_Click
+        AddHandler Me.BtnAddWeight.MouseDown, AddressOf BtnAddWeight_MouseDown
         AddHandler Me.BtnAddWeight.MouseUp, AddressOf BtnAddWeight_MouseUp
         AddHandler Me.BtnClearWeight.Click, AddressOf BtnClearWeight_Click
         AddHandler Me.btnStart.Click, AddressOf btnStartClick

@@ -123,7 +123,7 @@ Public Class WeightSampling
         End If
 
     End Sub
-    Private Sub txtMO_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub textCustomerBarcode_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
         If e.KeyCode = Keys.Enter Then
             Dim sql As String
 
@@ -193,7 +193,7 @@ Public Class WeightSampling
         lblprobup.Visible = (MAX_WEIGHT > 0 And (CUR_WEIGHT > MAX_WEIGHT Or CUR_WEIGHT < MIN_WEIGHT))
         lblprobok.Visible = (MAX_WEIGHT > 0 And (CUR_WEIGHT <= MAX_WEIGHT And CUR_WEIGHT >= MIN_WEIGHT))
     End Sub
-    Private Sub BtnAddWeight_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub BtnAddWeight_MouseDown(ByVal sender As Object, ByVal e As EventArgs)
         inReadMode = True
         BackgroundWorker1.RunWorkerAsync()
 
@@ -218,7 +218,7 @@ Public Class WeightSampling
     End Function
 
     Private Sub BtnClearWeight_Click(ByVal sender As Object, ByVal e As EventArgs)
-        BtnAddWeight_Click(e, e)
+        BtnAddWeight_MouseDown(e, e)
         MAX_WEIGHT = 0
         MIN_WEIGHT = 0
         ShowIsValidWeight()

@@ -224,7 +224,7 @@ Partial Class ROTLabelPrintManager
         Me.ResumeLayout(False)
         Me.PerformLayout()
         AddHandler Me.txtBarcodeInput.KeyUp, AddressOf txtBarcodeinput_KeyUp
-        AddHandler Me.numericRollLength.KeyUp, AddressOf numericRollLength_KeyPress
+        AddHandler Me.numericRollLength.KeyUp, AddressOf numericRollLength_KeyUp
         AddHandler Me.numericRollLength.ValueChanged, AddressOf numericRollLength_ValueChanged
         AddHandler Me.txtPlusPAL.Leave, AddressOf txtPlusPAL_Leave
         AddHandler Me.timerCurrentTime.Tick, AddressOf timerCurrentTime_Tick

@@ -2,7 +2,7 @@ Imports Jn63Krt
 Namespace Global.Jn63Krt
 Partial Public Class ROTLabelPrintManager
 
-    Private Sub numericRollLength_KeyPress(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub numericRollLength_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs)
 
         Dim tryWeight As Double = CDbl(numericRollLength.Value) * 100 * (CDbl(palleteData.THICK) / 10) * (CDbl(palleteData.WIDTH) / 10) * CDbl(palleteData.GRAVITY) / 1000
         If tryWeight > 1 Then
